@@ -104,14 +104,14 @@ Public Class AddOn_VNC
         btnSave_Click(btnSave, New System.EventArgs())
 
         Dim iActionManager As New ActionManager()
-        iActionManager.InsertAction(txtHostName.Value.Trim(), ActionManager.ActionType.PluginAction, ActionManager.CommandType.StartCommand, "")
+        iActionManager.InsertAction(txtHostName.Value.Trim(), ActionManager.ActionType.VNC, ActionManager.CommandType.Start, "")
         statusLabel.Text = "VNC Server Start action inserted successfully !!"
         statusLabel.ForeColor = Drawing.Color.Green
     End Sub
 
     Protected Sub btnStopVNCServer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnStopVNCServer.Click
         Dim iActionManager As New ActionManager()
-        iActionManager.InsertAction(txtHostName.Value.Trim(), ActionManager.ActionType.PluginAction, ActionManager.CommandType.StopCommand, "")
+        iActionManager.InsertAction(txtHostName.Value.Trim(), ActionManager.ActionType.VNC, ActionManager.CommandType.Stop, "")
         statusLabel.Text = "VNC Server Stop action inserted successfully !!"
         statusLabel.ForeColor = Drawing.Color.Green
 

@@ -774,6 +774,13 @@ Optional ByVal innerText As String = Nothing) As XmlElement
         Dim watchCount As Integer = 0
         Dim watchName As String
 
+        ' The watchers of the previous call are stopped and disposed first, so that a change is
+        ' reported once and not once per call.
+        If Not FileSystemWatchersArray Is Nothing Then
+            For Each oldWatcher As FileSystemWatcher In FileSystemWatchersArray
+                If Not oldWatcher Is Nothing Then oldWatcher.Dispose()
+            Next
+        End If
         ' With no folders this creates an empty array and no watchers. Each call builds a new
         ' array of watchers.
         ReDim FileSystemWatchersArray(FoldersArray.Length - 1)

@@ -93,7 +93,7 @@ Module Module1
     Public Function Notify(ByVal Result As Integer, ByVal MessageString As String, Optional ByVal SMSNotify As Boolean = False)
         Try
             Dim Types() As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetTypes
-            Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance
+            Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static
             Dim TargetType As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetType(CallerNamespace & ".ProcessNotification")
             Dim ProcessNotification As System.Reflection.MethodInfo
             If SMSNotify Then
@@ -131,7 +131,7 @@ Module Module1
 
 
             Dim Types() As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetTypes
-            Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance
+            Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static
             Dim TargetType As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetType(CallerNamespace & ".Logging")
             Dim Log2DBDirect As System.Reflection.MethodInfo = TargetType.GetMethod("Log2DB", flags)
 
@@ -164,7 +164,7 @@ Module Module1
     Public Function LogRunCheckDateTime(ByVal Result As Integer)
         Try
             Dim Types() As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetTypes
-            Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance
+            Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static
             Dim TargetType As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetType(CallerNamespace & ".Logging")
             Dim LogRunCheckDateTimeDirect As System.Reflection.MethodInfo = TargetType.GetMethod("LogRunCheckDateTime", flags)
 
@@ -187,7 +187,7 @@ Module Module1
 
     Public Function Log(ByVal messagestring As String)
         Dim Types() As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetTypes
-        Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance
+        Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static
         Dim TargetType As System.Type = System.Reflection.Assembly.GetEntryAssembly.GetType(CallerNamespace & ".Logging")
         Dim logtextfile As System.Reflection.MethodInfo = TargetType.GetMethod("TextFileLogging", flags)
 

@@ -64,7 +64,8 @@ Public Class FrmConfigure
             .InitialDirectory = Path
         End With
         If Dialog.ShowDialog() = DialogResult.OK Then
-            txtLogPath.Text = Dialog.FileName
+            ' RunCheck searches a folder for the newest *.log, so keep the folder of the chosen file.
+            txtLogPath.Text = System.IO.Path.GetDirectoryName(Dialog.FileName)
         End If
     End Sub
 

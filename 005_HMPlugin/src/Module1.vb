@@ -720,4 +720,12 @@ Module Module1
 
     End Function
 
+    ' Status codes of a check: 0 OK, 1 warning, 2 critical (as cNTBackup returns them); Unknown when
+    ' the log folder is missing or the check fails.
+    Enum CheckStatus
+        OK = 0
+        Warning = 1
+        Critical = 2
+        Unknown = -1
+    End Enum
 End Module

@@ -618,6 +618,7 @@ Public Class ApplicationConfiguration
     Public Enum DesignTemplate As Integer
         Graph
         Grid
+        Chart = Graph
     End Enum
 
     Public Enum Liceance As Integer

@@ -133,7 +133,7 @@ Public Class MSSQL
 
 
             Case "ConfigGroup"
-                ReDim TableField(3, 2)
+                ReDim TableField(5, 2)
                 TableField(0, 0) = "HMClientVersion"
                 TableField(0, 1) = "String"
                 TableField(0, 2) = "NULL"
@@ -150,6 +150,14 @@ Public Class MSSQL
                 TableField(3, 0) = "HostName"
                 TableField(3, 1) = "String"
                 TableField(3, 2) = "NOT NULL"
+
+                TableField(4, 0) = "OSSerialNo"
+                TableField(4, 1) = "String"
+                TableField(4, 2) = "NULL"
+
+                TableField(5, 0) = "Location"
+                TableField(5, 1) = "String255"
+                TableField(5, 2) = "NULL"
 
             Case "Software"
 

@@ -9,6 +9,8 @@ Public Class clsBasePage
     Public Enum SortOrder
         Ascending = 1
         Descending = 2
+        Asc = Ascending
+        Desc = Descending
     End Enum
 
     Protected Property CompanyName() As String

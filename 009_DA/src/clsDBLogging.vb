@@ -263,7 +263,7 @@ Public Class clsDBLogging
         Public MySQLLogin As String = ""
         Public MySQLPassword As String = ""
         Public MySQLStayConnected As Boolean = False
-        Public MySqlConn As New MySql.Data.MySqlClient.MySqlConnection
+        Public MySqlConn As New Global.MySql.Data.MySqlClient.MySqlConnection
         ''' <summary>
         ''' dSet starts as an empty DataSet with no tables. ReadValue called before LoadData fails
         ''' at Tables(0) and returns False.
@@ -404,9 +404,9 @@ Public Class clsDBLogging
         ''' A backtick in the name is doubled, so a`b becomes `a``b`. Any failure returns False, and
         ''' the connection is closed only on success.
         ''' </summary>
-        Public Function CheckDatabase(ByVal Con As MySql.Data.MySqlClient.MySqlConnection) As Boolean
+        Public Function CheckDatabase(ByVal Con As Global.MySql.Data.MySqlClient.MySqlConnection) As Boolean
             Try
-                Dim sqlCom As New MySql.Data.MySqlClient.MySqlCommand
+                Dim sqlCom As New Global.MySql.Data.MySqlClient.MySqlCommand
 
                 sqlCom.Connection = Con
                 sqlCom.CommandText = "USE `" & Replace(MySQLDatabase, "`", "``") & "`"

@@ -20,7 +20,7 @@ Public Class NotifClasses
 
         Public Sub LoadDefaultParameters()
             _NotificationRule = 1
-            _NotificationTimeOut = CStr(3)
+            _NotificationTimeOut = "3 Hour"
             _LoggingFile = ""
         End Sub
 

@@ -74,7 +74,7 @@ Public Class Worker
     Public Sub DoWork()
 
         ' Order matters: the licence decides the edition, and the edition gates both the
-        ' Enterprise add-ons and which plugins start.
+        ' Pro add-ons and which plugins start.
         Try
             Dim id As Integer
             Dim LiceanceRead As Boolean = False
@@ -93,7 +93,7 @@ Public Class Worker
 
             ' Client side needs the licence to be both unexpired and registered. Server side
             ' depends on a configured config server; without one the licence stays unread.
-            If clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.clientside Then
+            If clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Local Then
                 If clsLiceance.IsExpired = False And clsLiceance.IsRegistred = True Then
                     LiceanceRead = True
                 End If
@@ -112,21 +112,21 @@ Public Class Worker
             End If
 
 
-            ' Valid client-side licence → Advance, valid server-side → Enterprise, otherwise
-            ' HMFree. clsFeatureLockUnlock is kept equal because CheckFeature gates each plugin
+            ' Valid client-side licence → Lite, valid server-side → Pro, otherwise
+            ' Free. clsFeatureLockUnlock is kept equal because CheckFeature gates each plugin
             ' below.
             If LiceanceRead Then
-                If clsLiceance.LiceanceVerificationAt = clsLiceance.VerificationAt.clientside Then
-                    clsLiceance.HMVersion = clsLiceance.Version.Advance
-                    clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Advance
-                ElseIf clsLiceance.LiceanceVerificationAt = clsLiceance.VerificationAt.serverside Then
-                    clsLiceance.HMVersion = Common.clsLiceance.Version.Enterprise
-                    clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Enterprise
+                If clsLiceance.LiceanceVerificationAt = clsLiceance.VerificationAt.Local Then
+                    clsLiceance.HMVersion = clsLiceance.Version.Lite
+                    clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Lite
+                ElseIf clsLiceance.LiceanceVerificationAt = clsLiceance.VerificationAt.Server Then
+                    clsLiceance.HMVersion = Common.clsLiceance.Version.Pro
+                    clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Pro
                 End If
 
             Else
-                clsLiceance.HMVersion = clsLiceance.Version.HMFree
-                clsFeatureLockUnlock.HMVersion = clsLiceance.Version.HMFree
+                clsLiceance.HMVersion = clsLiceance.Version.Free
+                clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
                 TextFileLogging("Registration information can not be validate starting PelveNia Free version !!")
             End If
 
@@ -143,7 +143,7 @@ Public Class Worker
             If Not ProcessNotification.NETSENDNotifObj.ReadParameters() Then ProcessNotification.NETSENDNotifObj.LoadDefaultParameters()
             If Not ProcessNotification.ScriptNotifObj.ReadParameters() Then ProcessNotification.ScriptNotifObj.LoadDefaultParameters()
 
-            If Common.clsLiceance.HMVersion = clsLiceance.Version.Enterprise Then
+            If Common.clsLiceance.HMVersion = clsLiceance.Version.Pro Then
 
                 ' CheckImport runs while DoReset is False; it becomes True only after the import.
                 DoReset = False
@@ -152,7 +152,7 @@ Public Class Worker
                 objImportConfig = New AddOn.ImportConfiguration
 
                 'Loading configuration XML files into registry
-                CheckImport()
+                objImportConfig.CheckImport()
                 DoReset = True
                 'Start checks
 

@@ -89,7 +89,7 @@ Public Class General_NotificationRule
 
                 'Alerting CONFIGURATION UPDATE
                 If hdnConfigType.Value = "Clients" Then
-                    Created.Plugins.clsPlugins.InsertIntoClientUpdate(txtHostName.Value, _Name)
+                    clsPlugins.InsertIntoClientUpdate(txtHostName.Value, _Name)
                 End If
 
                 statusLabel.Text = "Configuration saved successfully !!"

@@ -19,9 +19,8 @@ Imports System.Security.Permissions
 Module Module1
 
     ''' <summary>
-    ''' This name forms the registry path, the log prefix and the Export root element.
-    ''' SearchParameter hard-codes "AssetMgmt", so changing this alone stops Import from reading
-    ''' this module's own Export output.
+    ''' This name forms the registry path, the log prefix, the Export root element and the element
+    ''' SearchParameter reads.
     ''' </summary>
     Public _Name As String = "AssetMgmt"
     Public HardwareCheck As Boolean = True
@@ -274,7 +273,7 @@ Module Module1
     End Function
    
     ''' <summary>
-    ''' Returns the text of the first AssetMgmt/ParameterName element anywhere in the document. It
+    ''' Returns the text of the first _Name/ParameterName element anywhere in the document. It
     ''' returns "**Error**" when the node is absent, because InnerText on Nothing throws. An element
     ''' whose text is exactly "**Error**" cannot be told apart from a missing one.
     ''' </summary>
@@ -284,7 +283,7 @@ Module Module1
 
         Try
 
-            eDoc = Doc.SelectSingleNode("//AssetMgmt/" & ParameterName)
+            eDoc = Doc.SelectSingleNode("//" & _Name & "/" & ParameterName)
             SearchParameter = eDoc.InnerText
 
         Catch ex As Exception

@@ -1,6 +1,6 @@
 Imports System.Reflection
 
-Public Class clsGeneric
+Friend Class clsGeneric
 
     Public Function LogAssets(ByVal CheckName As String, ByVal dSet As DataSet)
         Dim myType() As Type

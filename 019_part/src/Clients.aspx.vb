@@ -1307,7 +1307,7 @@ Public Class Clients
     PageAjaxManager.Alert("Incorrect Action !!")
     Exit Sub
   End Select
-  oActionMan.InsertSystemAction(HostName, ActionManager.ActionType.SystemCommand, systemAction, "")
+  oActionMan.InsertSystemAction(HostName, ActionManager.ActionType.System, systemAction, "")
 
   PageAjaxManager.Alert(strAction & " Action Added Successfully !!")
 

@@ -260,13 +260,13 @@ Public Class TestPage
     End Function
     Private Function FilterCondition(ByVal Filter As Short) As Date
         Select Case Filter
-            Case ApplicationConfiguration.ShowRecords.All
+            Case ApplicationConfiguration.ShowRecords.LastMonth
                 Return (Now.Subtract((Now.AddMonths(1)) - Now))
-            Case ApplicationConfiguration.ShowRecords.Week
+            Case ApplicationConfiguration.ShowRecords.LastWeek
                 Return (Now.Subtract((Now.AddDays(7)) - Now))
-            Case ApplicationConfiguration.ShowRecords.Day
+            Case ApplicationConfiguration.ShowRecords.LastDay
                 Return (Now.Subtract((Now.AddDays(1)) - Now))
-            Case ApplicationConfiguration.ShowRecords.Hour
+            Case ApplicationConfiguration.ShowRecords.LastHour
                 Return (Now.Subtract((Now.AddHours(1)) - Now))
         End Select
     End Function
@@ -1321,7 +1321,7 @@ Public Class TestPage
 
             xGraph.DrawGraph(Me.chrtNotification, PluginList, ddlFilter.SelectedIndex, chkHeaderRecovered.Checked, Me.ViewState("CheckDate"))
 
-            If ddlFilter.SelectedIndex = ApplicationConfiguration.ShowRecords.Day Then
+            If ddlFilter.SelectedIndex = ApplicationConfiguration.ShowRecords.LastDay Then
                 Me.chrtNotification.XAxis.LabelRotationAngle = 0
             Else
                 Me.chrtNotification.XAxis.LabelRotationAngle = -45

@@ -105,7 +105,7 @@ Partial Public Class SiteConfiguration
                     txtDatabaseUserName.Text = ApplicationConfiguration.DatabaseUserName
                     txtDatabasePassword.Attributes.Add("value", ApplicationConfiguration.DatabasePassword)
                     cmbAuthentication.SelectedIndex = ApplicationConfiguration.AuthMode
-                    If ApplicationConfiguration.AuthMode = ApplicationConfiguration.AuthenticationMode.SQLSERVERAUTHENTICATION Then
+                    If ApplicationConfiguration.AuthMode = ApplicationConfiguration.AuthenticationMode.SQLServer Then
                         txtDatabaseUserName.Enabled = True
                         txtDatabasePassword.Enabled = True
                     Else

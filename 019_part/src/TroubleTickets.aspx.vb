@@ -292,11 +292,11 @@ Public Class Config_TroubleTickets
             ' Enum.Parse throws when the hidden value is no status name or number; statuses not
             ' listed leave the image unchanged.
             Select Case [Enum].Parse(GetType(TroubleTicket.Status), hdnStatus.Value)
-                Case TroubleTicket.Status.Criticle
+                Case TroubleTicket.Status.Open
                     imgStatus.Src = "~/App_Themes/Theme1/Images/Criticle.gif"
-                Case TroubleTicket.Status.Warning
+                Case TroubleTicket.Status.InCourse
                     imgStatus.Src = "~/App_Themes/Theme1/Images/Warning.gif"
-                Case TroubleTicket.Status.Recovers
+                Case TroubleTicket.Status.Finished
                     imgStatus.Src = "~/App_Themes/Theme1/Images/Recovers.gif"
             End Select
             hdnStatus.Dispose()

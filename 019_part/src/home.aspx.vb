@@ -259,7 +259,7 @@ Public Class Home
                     If Not dSet Is Nothing Then
                         chart = DirectCast(RadDockNotifications.FindControl("chartNotification"), RadChart)
                         Dim objGraph As New clsDrawGraph
-                        objGraph.DrawNotificationGraph(chart, dSet, ApplicationConfiguration.ShowRecords.Last24Hours)
+                        objGraph.DrawNotificationGraph(chart, dSet, ApplicationConfiguration.ShowRecords.LastDay)
                     End If
                 End If
 

@@ -491,6 +491,9 @@ Module Module1
 
                 End If
             Next
+            ' With no service selected the WHERE needs a term all the same: one that no service
+            ' matches, so that only AutoServiceStopNotify can report.
+            If f = 0 Then QueryString = QueryString & " DisplayName = ''"
             If _VerboseLogging = True Then Log("QueryString = " & QueryString)
             Dim wmiResults As ManagementObjectCollection = ExecuteWMIQuery(QueryString)
             If Not wmiResults Is Nothing Then
@@ -542,7 +545,9 @@ Module Module1
                     ' BinarySearch below only gives correct answers on a sorted array.
                     Array.Sort(serviceNameArr)
 
-                    iter = wmiResults.GetEnumerator
+                    ' Every service of the machine, so that the stopped automatic ones outside the
+                    ' selection are found.
+                    iter = ExecuteWMIQuery("Select * from Win32_Service").GetEnumerator
 
                     While iter.MoveNext()
 

@@ -22,6 +22,9 @@ Module Main
     Public VerboseLogging As Boolean = False
     Public myController As ServiceController
     Public Release As String
+    ' Read by the service's Logging module, which the console compiles for its plug-ins.
+    Public objHMLogger As HMLogger.Service
+    Public m_HostName As String
 
     Friend WithEvents form1 As MainForm
     Friend WithEvents nfiIcon As NotifyIcon

@@ -26,7 +26,7 @@ Partial Public Class MainForm
 
             ' Only the Client mode is checked locally. Every other value, including an
             ' unrecognised one, goes to the server check through the logger service.
-            If PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Client Then
+            If PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Local Then
                 If PelveNia.Common.clsLiceance.IsExpired = False And PelveNia.Common.clsLiceance.IsRegistred = True Then
                     IsLiceanceValid = True
                 End If
@@ -46,7 +46,7 @@ Partial Public Class MainForm
                 End If
             End If
 
-            If PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Client Then
+            If PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Local Then
                 If PelveNia.Common.clsLiceance.LiceanceType = PelveNia.Common.clsLiceance.Liceance.Trial Then
                     ' The day count is DateDiff in days from now to the expiry date. For example,
                     ' an expiry exactly 10 days from now shows "10 Days Remain".
@@ -84,21 +84,21 @@ Partial Public Class MainForm
 
             ' The edition is written to both clsLiceance and clsFeatureLockUnlock. The plugin
             ' tree's CheckFeature calls read the second one, so the two must be kept in step.
-            ' Valid on Client gives Edition1, valid on Server gives Edition2, and anything else
-            ' gives Edition3.
+            ' Valid on Local gives Lite, valid on Server gives Pro, and anything else
+            ' gives Free.
             If IsLiceanceValid = True Then
-                If PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Client Then
-                    PelveNia.Common.clsLiceance.HMVersion = PelveNia.Common.clsLiceance.Version.Edition1
-                    PelveNia.Common.clsFeatureLockUnlock.HMVersion = PelveNia.Common.clsLiceance.Version.Edition1
+                If PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Local Then
+                    PelveNia.Common.clsLiceance.HMVersion = PelveNia.Common.clsLiceance.Version.Lite
+                    PelveNia.Common.clsFeatureLockUnlock.HMVersion = PelveNia.Common.clsLiceance.Version.Lite
 
                 ElseIf PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Server Then
-                    PelveNia.Common.clsLiceance.HMVersion = PelveNia.Common.clsLiceance.Version.Edition2
-                    PelveNia.Common.clsFeatureLockUnlock.HMVersion = PelveNia.Common.clsLiceance.Version.Edition2
+                    PelveNia.Common.clsLiceance.HMVersion = PelveNia.Common.clsLiceance.Version.Pro
+                    PelveNia.Common.clsFeatureLockUnlock.HMVersion = PelveNia.Common.clsLiceance.Version.Pro
 
                 End If
             Else
-                PelveNia.Common.clsLiceance.HMVersion = PelveNia.Common.clsLiceance.Version.Edition3 'Unlicenced version
-                PelveNia.Common.clsFeatureLockUnlock.HMVersion = PelveNia.Common.clsLiceance.Version.Edition3
+                PelveNia.Common.clsLiceance.HMVersion = PelveNia.Common.clsLiceance.Version.Free 'Unlicenced version
+                PelveNia.Common.clsFeatureLockUnlock.HMVersion = PelveNia.Common.clsLiceance.Version.Free
             End If
 
 
@@ -302,7 +302,7 @@ vbCrLf + _
                 ' The flag is set after the refresh, so it holds True even if the recheck cleared
                 ' it.
                 IsLiceanceValid = True
-                ShowHideTabPages(ReadParameters.ShowView.Register)
+                ShowHideTabPages(Tabs.Registration)
             End If
 
         Catch ex As Exception
@@ -537,13 +537,13 @@ vbCrLf + _
             PluginID = CInt(e.Node.Tag)
             If PelveNia.Common.clsFeatureLockUnlock.CheckFeature(PluginMgmtObj.plugins.item(PluginID).Name) Then
                 SetCheckTABValues()
-                ShowHideTabPages(ReadParameters.ShowView.Check)
+                ShowHideTabPages(Tabs.Plugin)
             Else
-                ShowHideTabPages(ReadParameters.ShowView.FeatureLocked)
+                ShowHideTabPages(Tabs.FeatureCheck)
             End If
         Else
             SetPluginView(e.Node)
-            ShowHideTabPages(ReadParameters.ShowView.PluginCategory)
+            ShowHideTabPages(Tabs.PluginList)
         End If
     End Sub
 

@@ -1,7 +1,6 @@
 Option Strict Off
 Imports System.Web.Mail
 Imports Microsoft.Win32
-Imports Interop.VNCDLLLib
 Imports SystemInfo.reading
 Imports System.Data.SqlClient
 Imports ImportConfiguration

@@ -90,8 +90,8 @@ Module Module1
             'Call the sub Notify with reflection
             Dim myAssemblytypes() As System.Type = GetEntryAssembly().GetTypes()
 
-            ' The target must be a static, non-public method.
-            Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
+            ' The host's module methods are static and public.
+            Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public
 
             ' If CallerNamespace is unset or wrong, GetType returns Nothing, and the resulting
             ' exception is only logged.
@@ -133,7 +133,7 @@ Module Module1
 
             Dim myAssemblytypes() As System.Type = GetEntryAssembly().GetTypes()
 
-            Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
+            Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public
 
             Dim myAssemblyType As Type = GetEntryAssembly.GetType(CallerNamespace & ".Logging")
             Dim myMethodInfo As Reflection.MethodInfo = myAssemblyType.GetMethod("Log2DB", myBindingFlags)
@@ -172,7 +172,7 @@ Module Module1
             'Call the sub Log with reflection
             Dim myAssemblytypes() As System.Type = GetEntryAssembly().GetTypes()
 
-            Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
+            Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public
 
             Dim myAssemblyType As Type = GetEntryAssembly.GetType(CallerNamespace & ".Logging")
             Dim myMethodInfo As Reflection.MethodInfo = myAssemblyType.GetMethod("LogRunCheckDateTime", myBindingFlags)
@@ -200,7 +200,7 @@ Module Module1
         'Call the sub TextFileLogging with reflection
         Dim myAssemblytypes() As System.Type = GetEntryAssembly().GetTypes()
 
-        Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
+        Dim myBindingFlags As Reflection.BindingFlags = Reflection.BindingFlags.InvokeMethod Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public
 
         Dim myAssemblyType As Type = GetEntryAssembly.GetType(CallerNamespace & ".Logging")
         Dim myMethodInfo As Reflection.MethodInfo = myAssemblyType.GetMethod("TextFileLogging", myBindingFlags)

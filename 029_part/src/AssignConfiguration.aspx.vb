@@ -24,6 +24,8 @@ Public Class AssignConfiguration
     Private Configtype As String 'configuration Type
     Private Clientname As String 'Client Name
     Private Pluginname As String 'Plugin Name
+    Private Const CONFIGURATION As String = "Configuration" 'ConfigType sent by Configure.aspx
+    Private Const CONFIGALL As String = "ConfigAll"
     Dim oDB As New clsDBTransaction
 
     Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile

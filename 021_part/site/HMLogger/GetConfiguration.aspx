@@ -1,0 +1,2 @@
+<%@ Page AutoEventWireup="false" Inherits="GetConfiguration" %>
+<form id="form1" runat="server"></form>
