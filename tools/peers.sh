@@ -101,3 +101,18 @@ CONF
   exim4 -C $D/exim.conf -bd -q1m
   for i in $(seq 20); do ss -ltn | grep -q '127.0.0.1:25 ' && break; sleep 0.5; done
 fi
+# --- SQL Server stand-in (MariaDB + stubs/SqlServer) ---
+# MariaDB (Debian's mariadb-server) with the login sa / PelveNia-sa1, and the TDS stand-in
+# stubs/SqlServer on 127.0.0.1:1433 (its App.config Port) handing each batch to it. Log: /var/lib/pelvenia-sqlserver.
+if ! mysqladmin ping --silent >/dev/null 2>&1; then
+  service mariadb start >/dev/null 2>&1 || (setsid mysqld_safe >/dev/null 2>&1 < /dev/null &)
+  for i in $(seq 60); do mysqladmin ping --silent >/dev/null 2>&1 && break; sleep 0.5; done
+fi
+mysql -e "CREATE USER IF NOT EXISTS 'sa'@'localhost' IDENTIFIED BY 'PelveNia-sa1'; CREATE USER IF NOT EXISTS 'sa'@'127.0.0.1' IDENTIFIED BY 'PelveNia-sa1';
+  GRANT ALL PRIVILEGES ON *.* TO 'sa'@'localhost' WITH GRANT OPTION; GRANT ALL PRIVILEGES ON *.* TO 'sa'@'127.0.0.1' WITH GRANT OPTION;"
+if ! ss -ltn | grep -q '127.0.0.1:1433 '; then
+  D=/var/lib/pelvenia-sqlserver; mkdir -p $D
+  [ -f stubs/SqlServer/bin/Debug/net48/SqlServer.exe ] || dotnet build stubs/SqlServer/SqlServer.vbproj -v:q -nologo >/dev/null
+  (cd stubs/SqlServer/bin/Debug/net48 && setsid mono SqlServer.exe >$D/sqlserver.log 2>&1 < /dev/null &)
+  for i in $(seq 30); do ss -ltn | grep -q '127.0.0.1:1433 ' && break; sleep 0.5; done
+fi

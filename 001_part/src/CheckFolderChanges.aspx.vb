@@ -392,7 +392,7 @@ Public Class Plugins_CheckFolderChanges
             Dim Pattern As String
 
             For Each Pattern In FilePatternsArray
-                clsPlugins.WriteValue(Hostname, _Name, "FilePatternsArray ", Pattern, ConfigType, CStr(IIf(ConfigType = "Clients", "", hdnConfigName.Value)))
+                clsPlugins.WriteValue(Hostname, _Name, "FilePatternsArray", Pattern, ConfigType, CStr(IIf(ConfigType = "Clients", "", hdnConfigName.Value)))
             Next
 
 

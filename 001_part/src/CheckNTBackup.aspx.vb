@@ -19,7 +19,7 @@ Partial Class Plugins_CheckNTBackup
     Friend dSet As DataSet
     Public _Name As String = "CheckNTBackup"
     Public SearchArray() As String
-    Public Path As String = System.IO.Path.GetPathRoot(Environment.SystemDirectory).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data"
+    Public Path As String = System.IO.Path.GetPathRoot(Environment.SystemDirectory & System.IO.Path.DirectorySeparatorChar).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data"
     Public LogPath As String = ""
     Public CheckHour As Integer = 2
     Public CheckMinutes As Integer = 0

@@ -26,7 +26,7 @@ Public Class NotifClasses
 
         Public Sub LoadDefaultParameters()
             _NotificationRule = 1
-            _NotificationTimeOut = 3
+            _NotificationTimeOut = "3 Hour"
 
             _LoggingFile = ""
         End Sub

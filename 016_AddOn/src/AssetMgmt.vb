@@ -194,8 +194,8 @@ Public Class AssetMgmt
     Public Class Hardware
         Sub CheckHardware()
             Dim Table As DataTable = NewTable("Hardware", "HWName", "HWInfo", "Notes")
-            For Each Row As ManagementObject In ExecuteWMIQuery("Select Name, NumberOfCores from Win32_Processor")
-                Table.Rows.Add("Processor", Text(Row, "Name"), Text(Row, "NumberOfCores") & " cores")
+            For Each Row As ManagementObject In ExecuteWMIQuery("Select Name, NumberOfLogicalProcessors from Win32_Processor")
+                Table.Rows.Add("Processor", Text(Row, "Name"), Text(Row, "NumberOfLogicalProcessors") & " logical processors")
             Next
             For Each Row As ManagementObject In ExecuteWMIQuery("Select Manufacturer, Model, TotalPhysicalMemory from Win32_ComputerSystem")
                 Table.Rows.Add("Computer", Text(Row, "Manufacturer") & " " & Text(Row, "Model"), "")

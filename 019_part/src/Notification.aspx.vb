@@ -53,7 +53,7 @@ Public Class TestPage
 
     Dim oDB As New clsDBTransaction
     Dim PluginList As New ArrayList
-    Private myDTFI As Globalization.DateTimeFormatInfo = New System.Globalization.CultureInfo("en-US", False).DateTimeFormat
+    Private myDTFI As System.Globalization.DateTimeFormatInfo = New System.Globalization.CultureInfo("en-US", False).DateTimeFormat
 
     Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
         Get

@@ -5,7 +5,6 @@ Imports System.Data
 Imports System.Data.SqlClient
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.ImageClickEventArgs
-Imports System.Web.UI.ImageClickEventHandler
 Imports System.Text
 Imports Telerik.WebControls
 Imports System.IO

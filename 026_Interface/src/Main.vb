@@ -77,6 +77,8 @@ Module Main
 
             Release = System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.Major
             Release = Release & "." & System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.Minor
+            ' The update check compares the server's release with this one.
+            Check4Update.ActualRelease = Release
             myController = New ServiceController("PelveNia")
 
             ' Init must run after Release is built, because the tray tooltip includes it.

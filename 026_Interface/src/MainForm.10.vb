@@ -50,6 +50,14 @@ Partial Public Class MainForm
         bLoading = False
     End Sub
 
+    ' Runs once, a second after MainForm_Load: the update check that the Check for update page
+    ' promises every time the interface starts (silent when the version is current).
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        Timer1.Enabled = False
+        Main.Check4Update.ReadParameters()
+        If Main.Check4Update.Enabled Then Main.Check4Update.Check(False)
+    End Sub
+
     Private Sub MainForm_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             If NeedSaving = True Then

@@ -511,7 +511,7 @@ vbCrLf + _
             If RegFunctions.ReadValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\PluginCategoryIcon\" & CateroryName, IconFile) Then
                 ' The registry value holds only the file name. The folder is always
                 ' Checks\CategoryIcons under the startup path.
-                CategoryImage = Image.FromFile(Application.StartupPath & "\Checks\CategoryIcons\" & IconFile)
+                CategoryImage = Image.FromFile(IO.Path.Combine(Application.StartupPath, "Checks", "CategoryIcons", IconFile))
             End If
         Catch ex As Exception
             MsgBox(ex.ToString())
@@ -576,5 +576,58 @@ vbCrLf + _
                 PictureBox1.Image = GetImage("critical1.png")
         End Select
     End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        PluginMgmtObj.plugins.item(PluginID).About()
+    End Sub
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+        PluginMgmtObj.plugins.item(PluginID).Configure()
+    End Sub
+
+    ''' <summary>
+    ''' The plug-in logs and notifies through this program's Logging and ProcessNotification
+    ''' modules (found by reflection), which get the saved settings here as the service's worker
+    ''' gives them at its start.
+    ''' </summary>
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        Me.Cursor = Cursors.WaitCursor
+        Try
+            Logging.LoggingEnabled = SetupLoggerService()
+            Main.objHMLogger = objHMLogger
+            Main.m_HostName = PelveNia.Common.clsGeneric.ReadHostName()
+            If Not ProcessNotification.NotifProcEngObj.ReadParameters() Then ProcessNotification.NotifProcEngObj.LoadDefaultParameters()
+            If Not ProcessNotification.EmailNotifObj.ReadParameters() Then ProcessNotification.EmailNotifObj.LoadDefaultParameters()
+            If Not ProcessNotification.SMSNotifObj.ReadParameters() Then ProcessNotification.SMSNotifObj.LoadDefaultParameters()
+            If Not ProcessNotification.NETSENDNotifObj.ReadParameters() Then ProcessNotification.NETSENDNotifObj.LoadDefaultParameters()
+            If Not ProcessNotification.ScriptNotifObj.ReadParameters() Then ProcessNotification.ScriptNotifObj.LoadDefaultParameters()
+
+            PluginMgmtObj.plugins.item(PluginID).CheckNow()
+            SetCheckTABValues()
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        SetCheckTABValues()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the plug-ins of the chosen category node in the category view.
+    ''' </summary>
+    Private Sub SetPluginView(ByVal CategoryNode As TreeNode)
+        grpPluginView.Text = CategoryNode.Text
+        tvViewPlugin.Nodes.Clear()
+        For Each PluginNode As TreeNode In CategoryNode.Nodes
+            tvViewPlugin.Nodes.Add(PluginNode.Clone())
+        Next
+    End Sub
+
+    ' A plug-in node of the category view opens the plug-in as the plug-in tree does.
+    Private Sub tvViewPlugin_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvViewPlugin.AfterSelect
+        CheckTaskItem_click(sender, e)
+    End Sub
+
 
 End Class

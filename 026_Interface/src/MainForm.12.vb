@@ -514,6 +514,65 @@ Partial Public Class MainForm
         End Try
     End Function
 
+    ''' <summary>
+    ''' The page starts in Export with nothing ticked; the user ticks what to export.
+    ''' </summary>
+    Private Sub SET_ImportExportValues()
+        RadioButton1.Checked = True
+        For Each C As Janus.Windows.EditControls.UICheckBox In New Janus.Windows.EditControls.UICheckBox() {ImpExp1, ImpExp2, ImpExp3, ImpExp5, ImpExp6, ImpExp7, ImpExp8, ImpExp9, ImpExp10, ImpExp11}
+            C.Checked = False
+        Next
+        Dim T As TreeNode, N As TreeNode
+        For Each T In tvImportExportPlugins.Nodes
+            T.Checked = False
+            For Each N In T.Nodes
+                N.Checked = False
+                N.BackColor = Color.Transparent
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Switching to Import ticks what the chosen file holds (a simulated import); switching back
+    ''' to Export clears the ticks. The file is the one Import Configurations downloaded, else the
+    ''' one the user picks.
+    ''' </summary>
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+        If RadioButton1.Checked Then
+            SET_ImportExportValues()
+        ElseIf ImportFile <> "" Then
+            Import(ImportFile, True)
+        ElseIf OpenFileDialog1.ShowDialog() = DialogResult.OK Then
+            Import(OpenFileDialog1.FileName, True)
+        End If
+    End Sub
+
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
+        If RadioButton1.Checked Then
+            If SaveFileDialog2.ShowDialog() = DialogResult.OK Then
+                Export(SaveFileDialog2.FileName)
+            End If
+        ElseIf ImportFile <> "" Then
+            Import(ImportFile, False)
+        ElseIf OpenFileDialog1.FileName <> "" Then
+            Import(OpenFileDialog1.FileName, False)
+        End If
+    End Sub
+
+    Private Function HasCheckedChildNodes(ByVal ParentNode As TreeNode) As Boolean
+        For Each N As TreeNode In ParentNode.Nodes
+            If N.Checked Then Return True
+        Next
+        Return False
+    End Function
+
+    Private Function HasUnCheckedChildNodes(ByVal ParentNode As TreeNode) As Boolean
+        For Each N As TreeNode In ParentNode.Nodes
+            If Not N.Checked Then Return True
+        Next
+        Return False
+    End Function
+
 #End Region
 
 #Region "Track Changes"

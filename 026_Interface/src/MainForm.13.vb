@@ -105,6 +105,23 @@ Partial Public Class MainForm
         End If 'From If registered check
     End Sub
 
+    Private Sub tvNotification_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvNotification.AfterSelect
+        If clsFeatureLockUnlock.CheckFeature(e.Node.Text.Trim) Then
+            Select Case e.Node.Text.Trim.ToUpper
+                Case "E-MAIL"
+                    ShowHideTabPages(Tabs.EMail)
+                Case "SMS"
+                    ShowHideTabPages(Tabs.SMS)
+                Case "NET SEND"
+                    ShowHideTabPages(Tabs.NETSEND)
+                Case "SCRIPT"
+                    ShowHideTabPages(Tabs.SCRIPT)
+            End Select
+        Else
+            ShowHideTabPages(Tabs.FeatureCheck)
+        End If
+    End Sub
+
 #Region "VNC"
     ''' <summary>
     ''' SET_ copies from cVNC into the controls, and GET_ copies from the controls back into cVNC.

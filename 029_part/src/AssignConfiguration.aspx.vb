@@ -167,7 +167,7 @@ Public Class AssignConfiguration
     Private Sub InsertClientUpdate(ByVal Configtype As String, ByVal ClientName As String, ByVal PlugName As String, ByVal ConfigurationName As String)
         Dim dtPluginNames As DataTable
 
-        Dim Query As New Text.StringBuilder
+        Dim Query As New System.Text.StringBuilder
         Dim oRow As DataRow
 
         ' A single plugin is requeued by delete-then-insert, which leaves one ClientUpdate row per

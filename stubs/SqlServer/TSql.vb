@@ -134,33 +134,33 @@ Public Module TSql
 
     Public Function Parse(sql As String) As List(Of Stmt)
         Dim p As New StmtParser(Tokenize(sql))
-        Return p.List(False)
+        Return p.ParseList(False)
     End Function
 
     Private Class StmtParser
-        Private ReadOnly T As List(Of Tok)
+        Private ReadOnly Toks As List(Of Tok)
         Private P As Integer
 
-        Public Sub New(toks As List(Of Tok))
-            T = toks
+        Public Sub New(tokens As List(Of Tok))
+            Toks = tokens
         End Sub
 
         Private Sub Skip()
-            While P < T.Count AndAlso (T(P).Kind = TokKind.Space OrElse T(P).Text = ";") : P += 1 : End While
+            While P < Toks.Count AndAlso (Toks(P).Kind = TokKind.Space OrElse Toks(P).Text = ";") : P += 1 : End While
         End Sub
 
         Private Function NextIs(ParamArray words() As String) As Boolean
             Dim q = P + 1
-            While q < T.Count AndAlso T(q).Kind = TokKind.Space : q += 1 : End While
-            Return q < T.Count AndAlso T(q).IsW(words)
+            While q < Toks.Count AndAlso Toks(q).Kind = TokKind.Space : q += 1 : End While
+            Return q < Toks.Count AndAlso Toks(q).IsW(words)
         End Function
 
-        Public Function List(inBlock As Boolean) As List(Of Stmt)
+        Public Function ParseList(inBlock As Boolean) As List(Of Stmt)
             Dim l As New List(Of Stmt)
             Do
                 Skip()
-                If P >= T.Count Then Return l
-                If inBlock AndAlso T(P).IsW("END") Then
+                If P >= Toks.Count Then Return l
+                If inBlock AndAlso Toks(P).IsW("END") Then
                     P += 1
                     Return l
                 End If
@@ -170,18 +170,18 @@ Public Module TSql
 
         Private Function One() As Stmt
             Skip()
-            If P >= T.Count Then Return New BlockStmt
-            Dim t0 = T(P)
+            If P >= Toks.Count Then Return New BlockStmt
+            Dim t0 = Toks(P)
             If t0.IsW("BEGIN") AndAlso Not NextIs("TRAN", "TRANSACTION") Then
                 P += 1
-                Return New BlockStmt With {.Body = List(True)}
+                Return New BlockStmt With {.Body = ParseList(True)}
             End If
             If t0.IsW("IF") Then
                 P += 1
                 Dim st As New IfStmt With {.Cond = Collect("IF")}
                 st.ThenS = One()
                 Skip()
-                If P < T.Count AndAlso T(P).IsW("ELSE") Then
+                If P < Toks.Count AndAlso Toks(P).IsW("ELSE") Then
                     P += 1
                     st.ElseS = One()
                 End If
@@ -197,8 +197,8 @@ Public Module TSql
         ''' <summary>Tokens up to the start of the next statement (T-SQL needs no semicolons).</summary>
         Private Function Collect(kind As String) As List(Of Tok)
             Dim l As New List(Of Tok), depth = 0, cases = 0, seen = False, prev As Tok = Nothing
-            While P < T.Count
-                Dim t = T(P)
+            While P < Toks.Count
+                Dim t As Tok = Toks(P)
                 If t.Kind <> TokKind.Space Then
                     If depth = 0 AndAlso t.Text = ";" Then Exit While
                     If t.Text = "(" Then depth += 1
@@ -212,7 +212,8 @@ Public Module TSql
                         ElseIf kind = "INSERT" AndAlso u = "VALUES" Then
                             seen = True
                         ElseIf cases = 0 AndAlso Starters.Contains(u) Then
-                            Dim goesOn = prev IsNot Nothing AndAlso (prev.IsW("ON", "AS", "FOR", "UNION", "ALL", "EXCEPT", "INTERSECT", "TABLE", "DATABASE") OrElse prev.Text = "(")
+                            Dim goesOn = prev IsNot Nothing AndAlso ((u = "SELECT" AndAlso (prev.IsW("AS", "FOR", "UNION", "ALL", "EXCEPT", "INTERSECT") OrElse prev.Text = "(")) OrElse
+                                ((u = "DELETE" OrElse u = "UPDATE") AndAlso prev.IsW("ON")) OrElse (u = "IF" AndAlso prev.IsW("TABLE", "DATABASE")))
                             If Not goesOn AndAlso Not seen AndAlso ((kind = "INSERT" AndAlso u = "SELECT") OrElse (kind = "UPDATE" AndAlso u = "SET")) Then
                                 seen = True
                                 goesOn = True
@@ -280,7 +281,7 @@ Public Module TSql
     Private Class Rewriter
         Public L As List(Of Tok)
         Public Ddl As Boolean
-        Private Alias As Integer
+        Private Aliases As Integer
 
         Private Function Match(i As Integer) As Integer
             Dim d = 0
@@ -318,6 +319,7 @@ Public Module TSql
             For k = 1 To L.Count - 2
                 If L(k).Text <> "+" Then Continue For
                 Dim p = L(k - 1), n = L(k + 1)
+                If p.Kind = TokKind.Num OrElse n.Kind = TokKind.Num Then Continue For ' '12' + 1 adds, as in T-SQL
                 Dim stringy = p.Kind = TokKind.Str OrElse n.Kind = TokKind.Str OrElse (IsFunc(k + 1) AndAlso CharCall(k + 1))
                 If Not stringy AndAlso p.Text = ")" Then
                     Dim d = 0
@@ -404,8 +406,8 @@ Public Module TSql
                 Dim top As String = Nothing
                 Dim inner = Scope(i + 1, j, top)
                 If top IsNot Nothing AndAlso prev IsNot Nothing AndAlso prev.IsW("IN") Then
-                    Alias += 1
-                    sb.Append("(SELECT * FROM (" & inner & ") AS _top" & Alias & ") ")
+                    Aliases += 1
+                    sb.Append("(SELECT * FROM (" & inner & ") AS _top" & Aliases & ") ")
                 ElseIf Ddl AndAlso prev IsNot Nothing AndAlso prev.IsW("WITH") Then
                     ' index options: dropped
                 Else

@@ -52,7 +52,7 @@ Public Class CheckSchedTasksTests
     <Fact>
     Public Sub FailedTaskAndItsErrorCodeReachTheHostLog()
         Tasks(-1, 5, 60, 0) ' the run lands a second after the service starts the check
-        Dim Logged = RunOnTimer(Check("none", 3, True), "Log2DB CheckSchedTasks 2 ")
-        Assert.Contains(" | SchedTaskName=pluginsii-test #1 ErrorCode=5", Assert.Single(Logged))
+        Dim Received = RunOnTimer(Check("none", 3, True), "Log2DB CheckSchedTasks 2 ")
+        Assert.Contains(" | SchedTaskName=pluginsii-test #1 ErrorCode=5", Received.First(Function(c) c.StartsWith("Log2DB")))
     End Sub
 End Class

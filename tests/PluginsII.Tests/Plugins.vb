@@ -10,13 +10,13 @@ Imports PluginMGMT
 ''' PluginEngine, with PluginHost as the entry assembly) and sets it up through its XML import.
 ''' </summary>
 Module Plugins
-    Private Const Category As String = "PluginsIITests"
+    ' The path as PluginEngine spells it: Mono keeps one copy of a key per spelling of its path.
+    Private Const CategoryKey As String = "Software\\PelveNia\\Plugins\\pluginsiitests\\"
 
     Function Load(ByVal Name As String, ByVal Part As String) As Check_Plugin
         PluginHost.Host.BecomeEntryAssembly()
-        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\PelveNia\Check\" & Name, False)
         Dim Dll As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../" & Part & "/src/bin/Debug/net48/" & Name & ".dll"))
-        Using Key = Registry.LocalMachine.CreateSubKey("Software\PelveNia\Plugins\" & Category)
+        Using Key = Registry.LocalMachine.CreateSubKey(CategoryKey)
             Key.SetValue(Name, Dll)
         End Using
         Try
@@ -24,7 +24,9 @@ Module Plugins
             Assert.True(Engine.LoadPlugins())
             Return Engine.plugins.toArray().First(Function(Plugin) Plugin.Name = Name)
         Finally
-            Registry.LocalMachine.DeleteSubKeyTree("Software\PelveNia\Plugins\" & Category, False)
+            Using Key = Registry.LocalMachine.OpenSubKey(CategoryKey, True)
+                Key.DeleteValue(Name)
+            End Using
         End Try
     End Function
 
@@ -45,22 +47,22 @@ Module Plugins
     End Sub
 
     ''' <summary>
-    ''' Runs the plug-in on its timer, as the service does, until the host has received Count calls
-    ''' of the form Prefix (at most 20 s); returns them.
+    ''' Runs the plug-in on its timer, as the service does, until the host has received a call
+    ''' starting with Prefix (at most 20 s); returns every call the host received.
     ''' </summary>
-    Function RunOnTimer(ByVal Plugin As Check_Plugin, ByVal Prefix As String, Optional ByVal Count As Integer = 1) As String()
+    Function RunOnTimer(ByVal Plugin As Check_Plugin, ByVal Prefix As String) As String()
         SyncLock PluginHost.Host.Calls : PluginHost.Host.Calls.Clear() : End SyncLock
         Plugin.StartCheck()
         Try
-            Dim Found As String() = {}
+            Dim Received As String() = {}
             For Wait As Integer = 1 To 200
                 SyncLock PluginHost.Host.Calls
-                    Found = PluginHost.Host.Calls.Where(Function(c) c.StartsWith(Prefix)).ToArray()
+                    Received = PluginHost.Host.Calls.ToArray()
                 End SyncLock
-                If Found.Length >= Count Then Exit For
+                If Received.Any(Function(c) c.StartsWith(Prefix)) Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Return Found
+            Return Received
         Finally
             Plugin.StopCheck()
         End Try

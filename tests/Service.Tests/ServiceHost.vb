@@ -31,6 +31,7 @@ Module ServiceHost
         ' What SetupLoggerService does for a configured server.
         PelveNia.Logging.LoggingEnabled = True
         PelveNia.Module1.objHMLogger = New PelveNia.HMLogger.Service(ServerName)
+        PelveNia.Module1.m_HostName = PelveNia.Common.clsGeneric.ReadHostName()
         SyncLock Calls : Calls.Clear() : End SyncLock
     End Sub
 

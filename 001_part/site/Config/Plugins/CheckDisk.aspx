@@ -1,0 +1,35 @@
+<%@ Page AutoEventWireup="false" Inherits="Plugins_CheckDisk" %>
+<%@ Register TagPrefix="uc1" TagName="ucFrequency" Src="~/UserControls/ucFrequency.ascx" %>
+<%@ Register TagPrefix="rad" Namespace="Telerik.WebControls" Assembly="Telerik.WebControls" %>
+<html>
+<head><title>CheckDisk</title>
+<script type="text/javascript">
+function OnChange(type) {
+  document.getElementById('Label4').innerHTML = (type == 'Percentage') ? '%' : 'Mb';
+}
+</script>
+</head>
+<body>
+<form id="form1" runat="server">
+  <h3><asp:Label ID="PluginName" runat="server" /></h3>
+  <div id="DivHostName" runat="server">Host name: <asp:TextBox ID="txtHostName" runat="server" ReadOnly="true" /></div>
+  <table>
+    <tr><td>Alert when the free space is below</td><td><asp:TextBox ID="CheckDiskValue" runat="server" Columns="8" /> <asp:Label ID="Label4" runat="server" Text="%" /> <asp:RequiredFieldValidator ID="RequiredFieldCheckCheckDiskValue" runat="server" ControlToValidate="CheckDiskValue" ErrorMessage="Enter the threshold" Display="Dynamic" /> <asp:RegularExpressionValidator ID="RegExValNumericOnly" runat="server" ControlToValidate="CheckDiskValue" ValidationExpression="^\d+(\.\d+)?$" ErrorMessage="Numbers only" Display="Dynamic" /></td></tr>
+    <tr><td>Threshold in</td><td><asp:RadioButton ID="RadioButton1" runat="server" GroupName="CheckType" Text="Percentage" /> <asp:RadioButton ID="RadioButton2" runat="server" GroupName="CheckType" Text="Megabytes" /></td></tr>
+  </table>
+  <uc1:ucFrequency ID="UcFrequency1" runat="server" />
+  <asp:CheckBox ID="CheckBox1" runat="server" Text="Check enabled" /><br />
+  <asp:CheckBox ID="CheckBox2" runat="server" Text="Logging enabled" /><br />
+  <asp:CheckBox ID="CheckBox4" runat="server" Text="Notify by e-mail" /><br />
+  <asp:CheckBox ID="chkSMSNotify" runat="server" Text="Notify by SMS" /><br />
+  <rad:RadAjaxPanel ID="AjaxPanelSave" runat="server" LoadingPanelID="LoadingPanel1">
+    <asp:Button ID="btnSave" runat="server" Text="Save" />
+    <asp:Button ID="btnAssignTo" runat="server" Text="Assign To" CausesValidation="false" />
+    <asp:Label ID="statusLabel" runat="server" />
+  </rad:RadAjaxPanel>
+  <input type="hidden" id="hdnConfigType" runat="server" />
+  <input type="hidden" id="hdnConfigName" runat="server" />
+  <rad:AjaxLoadingPanel ID="LoadingPanel1" runat="server"><asp:Image ID="Image2" runat="server" AlternateText="Loading..." /></rad:AjaxLoadingPanel>
+</form>
+</body>
+</html>

@@ -1,0 +1,39 @@
+Imports PelveNia.Common
+
+' P8 CheckSmtp (017): a test mail through the SMTP server on 127.0.0.1 (exim4, tools/peers.sh);
+' 0 when sent, 2 on error. The Free edition refuses the check, so each test sets the edition itself.
+Public Class CheckSmtpTests
+    Implements IDisposable
+
+    Public Sub New()
+        Assert.False(clsFeatureLockUnlock.CheckFeature("CheckSmtp"))
+        clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Lite
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
+    End Sub
+
+    Private Shared Function Check(ByVal Server As String) As PluginMGMT.Check_Plugin
+        Check = Load("CheckSmtp", "017_HMPlugin")
+        Assert.True(clsFeatureLockUnlock.CheckFeature(Check.Name))
+        Configure(Check, "<SmtpServer>" & Server & "</SmtpServer><EmailFrom>pelvenia@localhost</EmailFrom><EmailTo>pluginsii@localhost</EmailTo>" &
+                  "<SMTPAuthenticated>False</SMTPAuthenticated><SMTPAuthUsername></SMTPAuthUsername><SMTPAuthPassword></SMTPAuthPassword>")
+        Check.CheckNow()
+    End Function
+
+    <Fact>
+    Public Sub TestMailIsSentThroughTheServer()
+        Dim Plugin = Check("127.0.0.1")
+        Assert.Equal(0, Plugin.LastStatus)
+        Assert.Equal("Mail sent through SMTP server: 127.0.0.1", Plugin.LastStatusDetails)
+        Assert.Contains("Subject: PelveNia CheckSmtp test from pluginsii", IO.File.ReadAllText("/var/lib/pelvenia-smtp/mail/mailbox"))
+    End Sub
+
+    <Fact>
+    Public Sub ServerThatCannotBeReachedIsCritical()
+        Dim Plugin = Check("no-such-host.invalid")
+        Assert.Equal(2, Plugin.LastStatus)
+        Assert.Equal("Failed to send mail through SMTP server: no-such-host.invalid", Plugin.LastStatusDetails)
+    End Sub
+End Class
