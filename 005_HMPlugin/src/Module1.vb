@@ -47,7 +47,8 @@ Module Module1
     '*************************************************************
 
     'This parameter has the path for NTBackup logfiles
-    Public Path As String = System.IO.Path.GetPathRoot(Environment.SystemDirectory).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data"
+    ' Under Mono SystemDirectory is empty, and GetPathRoot("") throws; with the separator the root is "/".
+    Public Path As String = System.IO.Path.GetPathRoot(Environment.SystemDirectory & System.IO.Path.DirectorySeparatorChar).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data"
 
 
     Friend myDTFI As System.Globalization.DateTimeFormatInfo
@@ -407,7 +408,7 @@ Module Module1
             If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\Hostname", Hostname) Then GetHostname() : ReadSucceded = False
             ' Same default as the field initializer. With a system directory of
             ' C:\WINDOWS\system32, the root is "C:\" and the folder is appended to it.
-            If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\Path", Path) Then Path = System.IO.Path.GetPathRoot(Environment.SystemDirectory).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data" : ReadSucceded = False
+            If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\Path", Path) Then Path = System.IO.Path.GetPathRoot(Environment.SystemDirectory & System.IO.Path.DirectorySeparatorChar).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data" : ReadSucceded = False
             If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\CheckHour", CheckHour) Then CheckHour = 2 : ReadSucceded = False
             If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\CheckMinutes", CheckMinutes) Then CheckMinutes = 0 : ReadSucceded = False
             If Not ReadSearchArray() Then

@@ -187,6 +187,14 @@ Namespace Janus.Windows.UI.Dock
                 For Each p As UIPanelBase In _panels
                     p.Visible = p Is value
                 Next
+                ' The shown panel's tree takes the focus, as in a docked panel that is activated, and
+                ' like the Windows tree view it then selects its first node when none is selected.
+                For Each inner As Control In value.Controls
+                    For Each tree As TreeView In inner.Controls.OfType(Of TreeView)()
+                        If tree.SelectedNode Is Nothing AndAlso tree.Nodes.Count > 0 Then tree.SelectedNode = tree.Nodes(0)
+                        tree.Focus()
+                    Next
+                Next
                 Dim m As UIPanelManager = Manager
                 If m Is Nothing AndAlso TypeOf Parent Is UIPanelBase Then m = CType(Parent, UIPanelBase).Manager
                 If m IsNot Nothing Then m.OnGroupSelectedPanelChanged(Me, value)
