@@ -29,21 +29,23 @@ userdb {
 mail_location = maildir:~/Maildir
 CONF
   echo "pelvenia:{PLAIN}pelvenia" > $D/users
-  find $M/new $M/cur -type f | grep -q . || printf 'From: peers@localhost\r\nTo: pelvenia@localhost\r\nSubject: Welcome to the local POP3 mailbox\r\nDate: Tue, 15 Dec 2026 01:00:00 +0000\r\n\r\nThis message was put here by tools/peers.sh.\r\n' > $M/new/welcome
+  ls $M/new $M/cur | grep -q ^welcome || printf 'From: peers@localhost\r\nTo: pelvenia@localhost\r\nSubject: Welcome to the local POP3 mailbox\r\nDate: Tue, 15 Dec 2026 01:00:00 +0000\r\n\r\nThis message was put here by tools/peers.sh.\r\n' > $M/new/welcome
   chown -R mail:mail $D/mail
-  dovecot -c $D/dovecot.conf
+  dovecot -c $D/dovecot.conf </dev/null >/dev/null 2>&1
 fi
 # --- site (fastcgi-mono-server4 + nginx) ---
 # The web site on http://127.0.0.1/ (agents: ServerName 127.0.0.1): tools/site.sh assembles
 # /var/lib/pelvenia-site/www from the built assemblies and markup; fastcgi-mono-server4 on
 # 127.0.0.1:9000 serves it behind nginx on 127.0.0.1:80. Logs in /var/lib/pelvenia-site.
+# Its outgoing web requests with no proxy of their own (the SMS test) take http_proxy: the outside services below.
 D=/var/lib/pelvenia-site
 bash tools/site.sh $D/www
 if ! ss -ltn | grep -q '127.0.0.1:9000 '; then
-  MONO_IOMAP=all setsid fastcgi-mono-server4 /applications=/:$D/www /socket=tcp:127.0.0.1:9000 >$D/fastcgi.log 2>&1 < /dev/null &
+  http_proxy=http://127.0.0.1:3128 no_proxy=127.0.0.1,localhost MONO_IOMAP=all setsid fastcgi-mono-server4 /applications=/:$D/www /socket=tcp:127.0.0.1:9000 >$D/fastcgi.log 2>&1 < /dev/null &
   for i in $(seq 30); do ss -ltn | grep -q '127.0.0.1:9000 ' && break; sleep 0.5; done
 fi
 if ! ss -ltn | grep -q '127.0.0.1:80 '; then
+  ss -ltn | grep -q ':80 ' && service nginx stop >/dev/null 2>&1  # Debian's default site holds *:80
   cat > $D/nginx.conf <<CONF
 pid $D/nginx.pid;
 error_log $D/nginx-error.log;
@@ -57,6 +59,7 @@ http {
     root $D/www;
     location / {
       fastcgi_pass 127.0.0.1:9000;
+      fastcgi_read_timeout 600;
       include /etc/nginx/fastcgi_params;
       fastcgi_param PATH_INFO "";
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
@@ -116,3 +119,23 @@ if ! ss -ltn | grep -q '127.0.0.1:1433 '; then
   (cd stubs/SqlServer/bin/Debug/net48 && setsid mono SqlServer.exe >$D/sqlserver.log 2>&1 < /dev/null &)
   for i in $(seq 30); do ss -ltn | grep -q '127.0.0.1:1433 ' && break; sleep 0.5; done
 fi
+# --- local Administrators group (CheckAdminGroup, 011) ---
+# Windows' local group "Administrators", which the WinNT:// stand-in (stubs/COM) reads from /etc/group: root is its member.
+getent group Administrators >/dev/null || groupadd Administrators
+id -nG root | grep -qw Administrators || gpasswd -a root Administrators >/dev/null
+# --- Xvfb :99 (console 026: WinForms tests and the tray) ---
+# An X server on display :99 for Interface.exe and tests/Console.Tests.
+if ! [ -e /tmp/.X11-unix/X99 ]; then
+  (Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 &)
+  for i in $(seq 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.1; done
+fi
+# --- outside services (stubs/OutsideServices) ---
+# Licence service, SMS gateway and update server as one HTTP proxy on 127.0.0.1:3128 (the callers' proxy
+# settings point there); the `net` command (NET SEND) in /usr/local/bin. Records and log: /var/lib/pelvenia-outside.
+if ! ss -ltn | grep -q '127.0.0.1:3128 '; then
+  D=/var/lib/pelvenia-outside; mkdir -p $D
+  [ -f stubs/OutsideServices/bin/Debug/net48/OutsideServices.exe ] || dotnet build stubs/OutsideServices/OutsideServices.vbproj -v:q -nologo >/dev/null
+  (cd stubs/OutsideServices/bin/Debug/net48 && setsid mono OutsideServices.exe >$D/outside.log 2>&1 < /dev/null &)
+  for i in $(seq 30); do ss -ltn | grep -q '127.0.0.1:3128 ' && break; sleep 0.5; done
+fi
+ln -sf "$PWD/stubs/OutsideServices/net" /usr/local/bin/net

@@ -164,7 +164,7 @@ Partial Class Plugins_CheckNTBackup
             End If
 
             If clsPlugins.ReadValue("Path", Path, dSet) = False Then
-                Path = System.IO.Path.GetPathRoot(Environment.SystemDirectory).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data"
+                Path = System.IO.Path.GetPathRoot(Environment.SystemDirectory & System.IO.Path.DirectorySeparatorChar).ToString & "Documents and Settings\Administrator\Local Settings\Application Data\Microsoft\Windows NT\NTBackup\data"
                 ret = False
             End If
             If clsPlugins.ReadValue("CheckHour", CheckHour, dSet) = False Then

@@ -4,8 +4,7 @@ Friend Module Universal_Private
     Public Priv_Type As String = "None"
 
     ''' <summary>
-    ''' Returns False for any type other than None and MSSQL, because those cases reach End Function
-    ''' without a Return. The constructor then resets such a setting to disabled with type None.
+    ''' Returns False for Oracle, which has no settings; the constructor then resets it to disabled with type None.
     ''' </summary>
     Public Function ReadValues() As Boolean
         ' Function reads values from registries, returns true if successful
@@ -23,7 +22,9 @@ Friend Module Universal_Private
                 Case "MSSQL"
                     Return MSSQLReadValues()
                 Case "MySQL"
+                    Return MySQLReadValues()
                 Case "MDB"
+                    Return MDBReadValues()
                 Case "Oracle"
             End Select
 

@@ -705,14 +705,18 @@ Module Module1
             If AutoFix And (num > 0 Or numUninst > 0) Then
 
                 'reload the list (remove uninstalled and/or add the newinstalled)
-                If DeleteKey("SOFTWARE\\PelveNia\\Check\\CheckInstalledSW\\SWList") Then
+                ' Single backslashes: Mono's registry takes "\\" for another key than the SWList that
+                ' ReadValues and WriteValues use, so the old list stayed.
+                If DeleteKey("SOFTWARE\PelveNia\Check\CheckInstalledSW\SWList") Then
                     ' AutoFix replaces the baseline with the current list. This run still reports
                     ' the change, and the next run reports OK unless something else changes.
                     ' DeleteKey also returns True when the key is absent, so the baseline is
                     ' replaced in that case too.
                     SWArray = Nothing
-                    ReDim SWArray(SWCollction.Length - 1)
-                    Array.Copy(SWCollction, SWArray, SWCollction.Length)
+                    ' The last slot, which listInstalledProgs always leaves Nothing, is not copied:
+                    ' WriteValues would store it as an unnamed program, "uninstalled" after a restart.
+                    ReDim SWArray(SWCollction.Length - 2)
+                    Array.Copy(SWCollction, SWArray, SWCollction.Length - 1)
 
                     ' This keeps NumOfSW as the last index. An empty current list gives -1.
                     NumOfSW = SWArray.Length - 1

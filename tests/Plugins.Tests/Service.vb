@@ -19,7 +19,6 @@ Module Service
         SyncLock NotificationFile
             If Reflection.Assembly.GetEntryAssembly() Is Nothing Then AppDomain.CurrentDomain.ExecuteAssembly(Path.Combine(Bin, "PelveNia.exe"))
         End SyncLock
-        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\PelveNia\Check\" & Name, False)
         ' Mono keeps a key's values per spelling of its path: this is PluginEngine's spelling.
         Dim Key As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\\PelveNia\\Plugins\\pluginstests\\")
         Key.SetValue(Name, Path.GetFullPath(Path.Combine(Bin, "../../../../..", Part, "src/bin/Debug/net48", Name & ".dll")))

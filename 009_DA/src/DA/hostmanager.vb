@@ -202,10 +202,7 @@ End Namespace
 Public Class clsDatabaseSetup
     Private m_ServerName As String
     Private m_DatabaseName As String
-    ''' <summary>
-    ''' Held as text; the Boolean property converts to and from it on each access.
-    ''' </summary>
-    Private m_UseIntegratedSecurity As String
+    Private m_UseIntegratedSecurity As Boolean
     Private m_DBUserName As String
     Private m_DBPassword As String
     Private m_ErrorMessage As String
