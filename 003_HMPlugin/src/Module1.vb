@@ -774,8 +774,8 @@ Optional ByVal innerText As String = Nothing) As XmlElement
         Dim watchCount As Integer = 0
         Dim watchName As String
 
-        ' The watchers of the previous call are stopped and disposed first, so that a change is
-        ' reported once and not once per call.
+        ' The watchers of the previous call are disposed first, so that a change is reported once
+        ' and not once per call, and a folder taken off the list is no longer watched.
         If Not FileSystemWatchersArray Is Nothing Then
             For Each oldWatcher As FileSystemWatcher In FileSystemWatchersArray
                 If Not oldWatcher Is Nothing Then oldWatcher.Dispose()

@@ -1,28 +1,12 @@
-Imports System.IO
 Imports System.Xml
-Imports System.Reflection
 
 ''' <summary>
-''' State, settings and logic of the network traffic check; CheckPlugin forwards to it. Settings
-''' live under HKLM\SOFTWARE\PelveNia\Check\CheckNetwork.
+''' The network traffic check: its settings under HKLM\SOFTWARE\PelveNia\Check\CheckNetwork and its
+''' check; the members every plug-in has are in Template.
 ''' </summary>
 Module Module1
     Public _Name = "CheckNetwork"
-    Private IconName As String = "HM_Plugin.Network.ico"
-
-    Friend CheckTimer As System.Threading.Timer
-    Friend CallerNamespace As String
-    Friend LastTime As DateTime
-    Friend LastResult As Integer
-    Friend Hostname As String
-    Friend _VerboseLogging As Boolean
-    Friend LoadedParameters As Boolean
-    Friend CheckSeconds As Integer
-    Friend CheckEnabled As Boolean
-    Friend LoggingEnabled As Boolean
-    Friend NotifyEnabled As Boolean
-    Friend SMSNotifyEnable As Boolean
-    Friend myDTFI As System.Globalization.DateTimeFormatInfo
+    Friend IconName As String = "HM_Plugin.Network.ico"
 
     ' "Simple", "Medium" or "Accurate", as chosen in the dialog and on the site.
     Public CheckType As String = "Medium"
@@ -31,262 +15,43 @@ Module Module1
     ' The rate measured by the last check, set by cNetwork.
     Public MediumMBPerSec As Long
 
-    Public Function CheckIcon() As System.Drawing.Image
-        Try
-            Return New System.Drawing.Bitmap(Assembly.GetCallingAssembly.GetManifestResourceStream(IconName))
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
-    End Function
-
-    Public Function GetLastStatus() As Integer
-        Dim Value As String
-        If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\GetLastStatus", Value) Then Return 0
-        Return CInt(Value)
-    End Function
-
-    Public Function GetLastStatusDetails() As String
-        Dim Value As String
-        If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\GetLastStatusDetails", Value) Then Return "The result details is null, maybe the check has never been started..."
-        Return Value
-    End Function
-
-    Public Function GetLastCheckTime() As DateTime
-        Try
-            Dim Value As String
-            If Not ReadValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\GetLastCheckTime", Value) Then Return Now
-            Return DateTime.Parse(Value, myDTFI)
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
-    End Function
-
-    Public Sub GetHostname()
-        Hostname = Environment.MachineName
-    End Sub
-
-    Public Function GetHostnameAlias() As String
-        Dim Value As String = ""
-        If Not ReadValue("HKLM\SOFTWARE\PelveNia\HostName", Value) Then Value = Environment.MachineName
-        Return Value
-    End Function
+    Friend CheckParameters() As String = {"CheckType", "CheckThreshold"}
 
     ''' <summary>
-    ''' Calls a Public Shared method of the host's module CallerNamespace.TypeName.
+    ''' cNetwork answers "OK", or the measured rates when they are over the threshold (critical).
     ''' </summary>
-    Private Sub CallHost(ByVal TypeName As String, ByVal MethodName As String, ByVal ParamArray Parameters() As Object)
-        Dim HostType As Type = Assembly.GetEntryAssembly.GetType(CallerNamespace & "." & TypeName)
-        HostType.GetMethod(MethodName, BindingFlags.Public Or BindingFlags.Static).Invoke(Nothing, Parameters)
+    Function Check(ByRef Details As String) As Integer
+        Details = New CheckNetwork.cNetwork().CheckNetworkNow(CheckThreshold)
+        Return IIf(Details = "OK", 0, 2)
+    End Function
+
+    Function ReadCheckValues(ByVal Key As String) As Boolean
+        ReadCheckValues = True
+        If Not ReadValue(Key & "CheckType", CheckType) Then CheckType = "Medium" : ReadCheckValues = False
+        If Not ReadValue(Key & "CheckThreshold", CheckThreshold) Then CheckThreshold = 5 : ReadCheckValues = False
+    End Function
+
+    Sub WriteCheckValues(ByVal Key As String)
+        WriteStringValue(Key & "CheckType", CheckType)
+        WriteStringValue(Key & "CheckThreshold", CheckThreshold)
     End Sub
 
-    Public Function Notify(ByVal Result As Integer, ByVal MessageString As String, Optional ByVal SMSNotify As Boolean = False)
-        Try
-            CallHost("ProcessNotification", IIf(SMSNotify, "ProcessNotificationEngineSMS", "ProcessNotificationEngine"), Hostname, _Name, Result, LastResult, LastTime, MessageString, False)
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
-    End Function
-
-    Public Function Log2DB(ByVal Result As Integer, ByVal MessageString As String)
-        Try
-            'Log only if Result change; the first OK after a failure is logged as 3 (fixed)
-            If Result = 0 And (LastResult = 0 Or LastResult = 3) Then Exit Function
-            If Result = 0 And (LastResult = 1 Or LastResult = 2) Then Result = 3
-            Dim Fields(,) As String = {{"MediumMBPerSec", "Integer", CStr(MediumMBPerSec)}}
-            CallHost("Logging", "Log2DB", Hostname, _Name, Result, MessageString, Fields)
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
-    End Function
-
-    Public Function LogRunCheckDateTime(ByVal Result As Integer)
-        Try
-            CallHost("Logging", "LogRunCheckDateTime", Hostname, _Name, Result, Now.ToString(myDTFI))
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
-    End Function
-
-    Public Function Log(ByVal MessageString As String)
-        CallHost("Logging", "TextFileLogging", "[" & _Name & "] " & MessageString)
-    End Function
-
-    Public Sub TimerStart()
-        Try
-            ReadValues()
-            If CheckEnabled Then CheckTimer.Change(CheckSeconds * 1000, CheckSeconds * 1000)
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
+    Sub ImportCheckValues(ByVal Doc As XmlDocument)
+        CheckType = SearchParameter(Doc, "CheckType")
+        CheckThreshold = CDbl(SearchParameter(Doc, "CheckThreshold"))
     End Sub
 
-    Public Sub TimerStop()
-        CheckTimer.Change(-1, -1)
+    Sub ExportCheckValues(ByVal Element As XmlElement)
+        CreateAppendElement(Element, "CheckType", CheckType)
+        CreateAppendElement(Element, "CheckThreshold", CheckThreshold)
     End Sub
 
-    Public Sub TimerFire(ByVal udtObject As Object)
-        If _VerboseLogging Then Log("Run Check")
-        RunCheck()
-    End Sub
-
-    Public Function ReadValue(ByVal KeyName As String, ByRef KeyValue As String) As Boolean
-        Try
-            KeyValue = CreateObject("Wscript.Shell").RegRead(KeyName)
-            Return True
-        Catch
-            Return False
-        End Try
-    End Function
-
-    Public Function WriteStringValue(ByVal KeyName As String, ByVal KeyValue As String) As Boolean
-        Try
-            CreateObject("Wscript.Shell").RegWrite(KeyName, KeyValue, "REG_SZ")
-            Return True
-        Catch
-            Log("Failed to Write registry value: " & KeyName)
-            Return False
-        End Try
-    End Function
-
-    ''' <summary>
-    ''' Text of the element ParameterName under the element _Name, or "**Error**" when missing.
-    ''' </summary>
-    Private Function SearchParameter(ByVal Doc As XmlDocument, ByVal ParameterName As String) As String
-        Try
-            Return Doc.SelectSingleNode("//" & _Name & "/" & ParameterName).InnerText
-        Catch ex As Exception
-            If _VerboseLogging Then Log("Error importing parameter:" & ParameterName)
-            Return "**Error**"
-        End Try
-    End Function
-
-    Public Function CreateAppendElement(ByVal parentNode As XmlNode, ByVal name As String, Optional ByVal innerText As String = Nothing) As XmlElement
-        Dim elem As XmlElement = parentNode.OwnerDocument.CreateElement(name)
-        If innerText IsNot Nothing Then elem.InnerText = innerText
-        parentNode.AppendChild(elem)
-        Return elem
-    End Function
-
-    Public Sub ReadValues()
-        'If a parameter doesn't exist, the default value is used and all are saved in the registry
-        Try
-            Dim ReadSucceded As Boolean = True
-            Dim Key As String = "HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\"
-            If _VerboseLogging Then Log("Reading Values")
-            If Not ReadValue(Key & "CheckSeconds", CheckSeconds) Then CheckSeconds = 60 : ReadSucceded = False
-            If Not ReadValue(Key & "CheckEnabled", CheckEnabled) Then CheckEnabled = False : ReadSucceded = False
-            If Not ReadValue(Key & "LoggingEnabled", LoggingEnabled) Then LoggingEnabled = False : ReadSucceded = False
-            If Not ReadValue(Key & "NotifyEnabled", NotifyEnabled) Then NotifyEnabled = False : ReadSucceded = False
-            If Not ReadValue(Key & "SMSNotifyEnable", SMSNotifyEnable) Then SMSNotifyEnable = False : ReadSucceded = False
-            If Not ReadValue(Key & "Hostname", Hostname) Then GetHostname() : ReadSucceded = False
-            If Not ReadValue(Key & "CheckType", CheckType) Then CheckType = "Medium" : ReadSucceded = False
-            If Not ReadValue(Key & "CheckThreshold", CheckThreshold) Then CheckThreshold = 5 : ReadSucceded = False
-            If Not ReadSucceded Then
-                If _VerboseLogging Then Log("Some parameters weren't readed correctly, I set it to the default values and saved")
-                WriteValues()
-            End If
-            LoadedParameters = True
-        Catch ex As Exception
-        End Try
-    End Sub
-
-    Public Sub WriteValues()
-        Try
-            Dim Key As String = "HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\"
-            If _VerboseLogging Then Log("Writing Values")
-            WriteStringValue(Key & "CheckSeconds", CheckSeconds)
-            WriteStringValue(Key & "CheckEnabled", CheckEnabled)
-            WriteStringValue(Key & "LoggingEnabled", LoggingEnabled)
-            WriteStringValue(Key & "NotifyEnabled", NotifyEnabled)
-            WriteStringValue(Key & "SMSNotifyEnable", SMSNotifyEnable)
-            WriteStringValue(Key & "Hostname", Hostname)
-            WriteStringValue(Key & "CheckType", CheckType)
-            WriteStringValue(Key & "CheckThreshold", CheckThreshold)
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
-    End Sub
-
-    Public Sub RunCheck(Optional ByVal interactive As Boolean = False)
-        Dim CheckResult As Integer
-        Dim CheckResultDetails As String = ""
-        Try
-            ' cNetwork answers "OK", or the measured rates when they are over the threshold.
-            CheckResultDetails = New CheckNetwork.cNetwork().CheckNetworkNow(CheckThreshold)
-            CheckResult = IIf(CheckResultDetails = "OK", 0, 2)
-
-            ' Interactive runs neither notify nor log; LastResult is still the previous run's here.
-            If Not interactive Then
-                If SMSNotifyEnable Then Notify(CheckResult, CheckResultDetails, True)
-                If NotifyEnabled Then Notify(CheckResult, CheckResultDetails)
-                If LoggingEnabled Then
-                    Log2DB(CheckResult, CheckResultDetails)
-                    LogRunCheckDateTime(CheckResult)
-                End If
-            End If
-
-            LastTime = Now
-            LastResult = CheckResult
-            WriteStringValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\GetLastStatus", CheckResult)
-            WriteStringValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\GetLastStatusDetails", CheckResultDetails)
-            WriteStringValue("HKLM\SOFTWARE\PelveNia\Check\" & _Name & "\GetLastCheckTime", Now.ToString(myDTFI))
-        Catch ex As Exception
-            Log(ex.ToString)
-        End Try
-    End Sub
-
-    Public Function Import(ByVal FileName As String, Optional ByVal Simulate As Boolean = False) As Boolean
-        Try
-            If _VerboseLogging Then Log("Starting Import")
-            Dim Doc As New XmlDocument
-            Doc.XmlResolver = Nothing
-            Doc.Load(FileName)
-
-            ' Every parameter must be present before any is taken.
-            For Each Parameter As String In New String() {"CheckSeconds", "CheckEnabled", "LoggingEnabled", "NotifyEnabled", "SMSNotifyEnable", "Hostname", "CheckType", "CheckThreshold"}
-                If SearchParameter(Doc, Parameter) = "**Error**" Then Return False
-            Next
-
-            If Not Simulate Then
-                CheckSeconds = CInt(SearchParameter(Doc, "CheckSeconds"))
-                CheckEnabled = CBool(SearchParameter(Doc, "CheckEnabled"))
-                LoggingEnabled = CBool(SearchParameter(Doc, "LoggingEnabled"))
-                NotifyEnabled = CBool(SearchParameter(Doc, "NotifyEnabled"))
-                SMSNotifyEnable = CBool(SearchParameter(Doc, "SMSNotifyEnable"))
-                Hostname = SearchParameter(Doc, "Hostname")
-                CheckType = SearchParameter(Doc, "CheckType")
-                CheckThreshold = CDbl(SearchParameter(Doc, "CheckThreshold"))
-            End If
-            Return True
-        Catch ex As Exception
-            If Not Simulate Then
-                Log(ex.ToString)
-            Else
-                MsgBox(ex.ToString)
-            End If
-        End Try
-    End Function
-
-    Public Function Export() As XmlElement
-        Try
-            If _VerboseLogging Then Log("Starting Export")
-            Dim Element As XmlElement = New XmlDocument().CreateElement(_Name)
-            CreateAppendElement(Element, "CheckSeconds", CheckSeconds)
-            CreateAppendElement(Element, "CheckEnabled", CheckEnabled)
-            CreateAppendElement(Element, "LoggingEnabled", LoggingEnabled)
-            CreateAppendElement(Element, "Hostname", Hostname)
-            CreateAppendElement(Element, "NotifyEnabled", NotifyEnabled)
-            CreateAppendElement(Element, "SMSNotifyEnable", SMSNotifyEnable)
-            CreateAppendElement(Element, "CheckType", CheckType)
-            CreateAppendElement(Element, "CheckThreshold", CheckThreshold)
-            Return Element
-        Catch ex As Exception
-            MsgBox(ex.ToString)
-        End Try
+    Function LogFields() As String(,)
+        Return {{"MediumMBPerSec", "Integer", CStr(MediumMBPerSec)}}
     End Function
 
     Public Function GetFieldsList() As String(,)
         'Fields logged to the database: type and name
-        Return New String(,) {{"Integer", "MediumMBPerSec"}}
+        Return {{"Integer", "MediumMBPerSec"}}
     End Function
 End Module

@@ -20,13 +20,11 @@ Public Class ConsoleTests
         Environment.SetEnvironmentVariable("PELVENIA_LOCK", IO.Path.Combine(IO.Path.GetTempPath(), "console-tests.lock"))
         Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\CheckForUpdate", "Enabled", "False")
         ' Every plug-in category needs its tree icon (the installation registers them).
-        Dim icon As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Checks", "CategoryIcons", "blank.png")
         Using plugins = Registry.LocalMachine.CreateSubKey("Software\PelveNia\Plugins"), icons = Registry.LocalMachine.CreateSubKey("Software\PelveNia\PluginCategoryIcon")
             For Each category As String In plugins.GetSubKeyNames()
-                icons.SetValue(category, icon)
+                icons.SetValue(category, "blank.png")
             Next
         End Using
-        Ui.SetMember(MainModule, "myController", New System.ServiceProcess.ServiceController("PelveNia"))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -34,6 +32,7 @@ Public Class ConsoleTests
                    For Each f As Form In Forms
                        f.Dispose()
                    Next
+                   Ui.SetMember(MainModule, "form1", Nothing)
                End Sub)
         clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
         If SavedConfigServer IsNot Nothing Then Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\AddOn\ImportConfiguration", "ConfigServer", SavedConfigServer)
@@ -69,20 +68,14 @@ Public Class ConsoleTests
     <Fact>
     Public Sub I1_TraySettingsOpensMainFormOnItsStartupPage()
         Ui.Run(Sub()
-                   Ui.CallMember(MainModule, "Init")
-                   Dim icon As NotifyIcon = CType(Ui.Member(MainModule, "nfiIcon"), NotifyIcon)
-                   Try
-                       Dim menu As ContextMenu = CType(Ui.Member(MainModule, "cntMenu"), ContextMenu)
-                       Assert.Equal({"Start", "Stop", "-", "&Settings", "-", "New &Trouble Ticket", "-", "&Exit"}, menu.MenuItems.Cast(Of MenuItem)().Select(Function(m) m.Text))
-                       menu.MenuItems(3).PerformClick()
-                       Dim f As Form = CType(Ui.Member(MainModule, "form1"), Form)
-                       Forms.Add(f)
-                       Assert.True(f.Visible)
-                       Assert.Same(Page(f, 0), Shown(f))
-                   Finally
-                       icon.Visible = False
-                       icon.Dispose()
-                   End Try
+                   Dim menu As ContextMenu = CType(Ui.Member(MainModule, "cntMenu"), ContextMenu)
+                   Assert.True(CType(Ui.Member(MainModule, "nfiIcon"), NotifyIcon).Visible)
+                   Assert.Equal({"Start", "Stop", "-", "&Settings", "-", "New &Trouble Ticket", "-", "&Exit"}, menu.MenuItems.Cast(Of MenuItem)().Select(Function(m) m.Text))
+                   menu.MenuItems(3).PerformClick()
+                   Dim f As Form = CType(Ui.Member(MainModule, "form1"), Form)
+                   Forms.Add(f)
+                   Assert.True(f.Visible)
+                   Assert.Same(Page(f, 0), Shown(f))
                End Sub)
     End Sub
 

@@ -1,15 +1,16 @@
 Imports System.Reflection
 Imports System.Threading
 
-' Runs the console's forms on one UI thread with a message loop (display :99, started by
-' tools/peers.sh), answers every message box with its first button and keeps its text.
+' Runs the console as it runs: Interface.exe's Sub Main on one UI thread of the test AppDomain (so
+' Interface is the entry assembly that plug-ins look up), on display :99 (tools/peers.sh). Every
+' message box is answered with its first button and its text kept.
 Module Ui
     Private ReadOnly Ready As New ManualResetEvent(False)
     Private Invoker As Control
     Public ReadOnly Messages As New List(Of String)
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
-    Sub New()
+    Private Sub Start()
         If Environment.GetEnvironmentVariable("DISPLAY") Is Nothing Then Environment.SetEnvironmentVariable("DISPLAY", ":99")
         Dim t As New Thread(Sub()
                                 Invoker = New Control()
@@ -18,7 +19,7 @@ Module Ui
                                 AddHandler closer.Tick, AddressOf AnswerMessageBoxes
                                 closer.Start()
                                 Ready.Set()
-                                Application.Run()
+                                AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Interface.exe"))
                             End Sub)
         t.IsBackground = True
         t.SetApartmentState(ApartmentState.STA)
@@ -39,6 +40,9 @@ Module Ui
 
     ''' <summary>Runs the action on the UI thread; message boxes it shows are answered.</summary>
     Public Sub Run(action As Action)
+        SyncLock Ready
+            If Invoker Is Nothing Then Start()
+        End SyncLock
         Dim err As Exception = Nothing
         Invoker.Invoke(Sub()
                            Try

@@ -10,6 +10,7 @@ Public Class CheckServicesTests
     Public Sub New()
         File.WriteAllText("/etc/init.d/" & Stopped, "#!/bin/sh" & vbLf & "# Short-Description: stopped service of the PelveNia tests" & vbLf & "[ ""$1"" = status ] && exit 3" & vbLf & "exit 0" & vbLf)
         Process.Start("chmod", "755 /etc/init.d/" & Stopped).WaitForExit()
+        Directory.CreateDirectory("/etc/rc2.d")
         Process.Start("ln", "-sf ../init.d/" & Stopped & " /etc/rc2.d/S01" & Stopped).WaitForExit()
     End Sub
 

@@ -20,14 +20,14 @@ Module Service
             If Reflection.Assembly.GetEntryAssembly() Is Nothing Then AppDomain.CurrentDomain.ExecuteAssembly(Path.Combine(Bin, "PelveNia.exe"))
         End SyncLock
         ' Mono keeps a key's values per spelling of its path: this is PluginEngine's spelling.
-        Dim Key As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\\PelveNia\\Plugins\\pluginstests\\")
-        Key.SetValue(Name, Path.GetFullPath(Path.Combine(Bin, "../../../../..", Part, "src/bin/Debug/net48", Name & ".dll")))
+        Const Category As String = "Software\\PelveNia\\Plugins\\pluginstests\\"
+        Registry.LocalMachine.CreateSubKey(Category).SetValue(Name, Path.GetFullPath(Path.Combine(Bin, "../../../../..", Part, "src/bin/Debug/net48", Name & ".dll")))
         Try
             Dim Engine As New PluginEngine
             Assert.True(Engine.LoadPlugins())
             Return Engine.plugins.toArray().First(Function(Plugin) Plugin.Name = Name)
         Finally
-            Key.DeleteValue(Name)
+            Registry.LocalMachine.DeleteSubKeyTree(Category, False)
         End Try
     End Function
 

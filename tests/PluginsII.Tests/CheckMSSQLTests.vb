@@ -15,11 +15,10 @@ Public Class CheckMSSQLTests
         clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
     End Sub
 
-    Private Shared Function Check(ByVal Password As String, Optional ByVal CheckSeconds As Integer = 60, Optional ByVal Report As Boolean = False) As PluginMGMT.Check_Plugin
+    Private Shared Function Check(ByVal Password As String, ParamArray Settings() As String) As PluginMGMT.Check_Plugin
         Check = Load("CheckMSSQL", "004_HMPlugin")
         Assert.True(clsFeatureLockUnlock.CheckFeature(Check.Name))
-        Configure(Check, "<DatabaseServer>127.0.0.1</DatabaseServer><UseWindowsAuthentication>False</UseWindowsAuthentication>" &
-                  "<ConnectionTimeout>5</ConnectionTimeout><UserName>sa</UserName><Password>" & Password & "</Password>", CheckSeconds, Report)
+        Configure(Check, {"DatabaseServer=127.0.0.1", "UseWindowsAuthentication=False", "ConnectionTimeout=15", "UserName=sa", "Password=" & Password}.Concat(Settings).ToArray())
     End Function
 
     <Fact>
@@ -39,9 +38,9 @@ Public Class CheckMSSQLTests
     End Sub
 
     <Fact>
-    Public Sub TimerRunReachesTheHostsNotificationAndLogging()
-        Dim Received = RunOnTimer(Check("wrong", 1, True), "LogRunCheckDateTime CheckMSSQL 2")
-        Assert.Contains("ProcessNotificationEngine CheckMSSQL 2 Failed to Connect SQL Server: 127.0.0.1", Received)
-        Assert.Contains("Log2DB CheckMSSQL 2 Failed to Connect SQL Server: 127.0.0.1 | DBServerName=127.0.0.1 ConnectionTime=5", Received)
+    Public Sub StartedByTheServiceItsResultReachesLoggingAndNotification()
+        Dim Found = RunOnTimer(Check("wrong", "CheckSeconds=1", "LoggingEnabled=True", "NotifyEnabled=True"), "Failed to Connect SQL Server: 127.0.0.1")
+        Assert.Contains("Actually logging: ", Found(0))
+        Assert.Contains(" - CheckMSSQL: CRITICAL", Found(1))
     End Sub
 End Class

@@ -3,7 +3,7 @@
 Public Class CheckNetworkTests
     Private Shared Function Check(ByVal Threshold As Double) As PluginMGMT.Check_Plugin
         Check = Load("CheckNetwork", "012_HMPlugin")
-        Configure(Check, "<CheckType>Accurate</CheckType><CheckThreshold>" & Threshold & "</CheckThreshold>")
+        Configure(Check, "CheckType=Accurate", "CheckThreshold=" & Threshold)
         Check.CheckNow()
     End Function
 

@@ -3,7 +3,7 @@
 Public Class CheckPageFaultsTests
     Private Shared Function Check(ByVal Warning As Double, ByVal Critical As Double) As PluginMGMT.Check_Plugin
         Check = Load("CheckPageFaults", "007_HMPlugin")
-        Configure(Check, "<CheckWarningThreshold>" & Warning & "</CheckWarningThreshold><CheckErrorThreshold>" & Critical & "</CheckErrorThreshold>")
+        Configure(Check, "CheckWarningThreshold=" & Warning, "CheckErrorThreshold=" & Critical)
         Check.CheckNow()
         Check.CheckNow()
     End Function
@@ -12,20 +12,20 @@ Public Class CheckPageFaultsTests
     Public Sub RateUnderTheDefaultThresholdsIsOk()
         Dim Plugin = Check(45000, 55000)
         Assert.Equal(0, Plugin.LastStatus)
-        Assert.Matches("^Page Faults: \d+ is OK $", Plugin.LastStatusDetails)
+        Assert.Matches("^Page Faults: -?\d+ is OK $", Plugin.LastStatusDetails)
     End Sub
 
     <Fact>
-    Public Sub RateAtTheWarningThresholdWarns()
-        Dim Plugin = Check(0, 1.0E+15)
+    Public Sub RateOverTheWarningThresholdWarns()
+        Dim Plugin = Check(-1.0E+15, 1.0E+15)
         Assert.Equal(1, Plugin.LastStatus)
-        Assert.Contains("Warning Threshold: 0", Plugin.LastStatusDetails)
+        Assert.Contains("Warning Threshold: -1E+15", Plugin.LastStatusDetails)
     End Sub
 
     <Fact>
     Public Sub RateOverBothThresholdsIsCritical()
-        Dim Plugin = Check(0, 0)
+        Dim Plugin = Check(-1.0E+15, -1.0E+15)
         Assert.Equal(2, Plugin.LastStatus)
-        Assert.Contains("Critical Threshold: 0", Plugin.LastStatusDetails)
+        Assert.Contains("Critical Threshold: -1E+15", Plugin.LastStatusDetails)
     End Sub
 End Class

@@ -20,9 +20,9 @@ Public Class CheckSchedTasksTests
                                       "pluginsii-test #2" & vbTab & Now.AddSeconds(-Ago2).ToString("o") & vbTab & Exit2 & vbLf)
     End Sub
 
-    Private Shared Function Check(ByVal Excluded As String, Optional ByVal CheckSeconds As Integer = 600, Optional ByVal Report As Boolean = False) As PluginMGMT.Check_Plugin
+    Private Shared Function Check(ByVal Excluded As String, ParamArray Settings() As String) As PluginMGMT.Check_Plugin
         Check = Load("CheckSchedTasks", "010_HMPlugin")
-        Configure(Check, "<NumOfExcludedTask>1</NumOfExcludedTask><Task_0>" & Excluded & "</Task_0>", CheckSeconds, Report)
+        Configure(Check, {"CheckSeconds=600", "NumOfExcludedTask=1", "Task_0=" & Excluded}.Concat(Settings).ToArray())
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -50,9 +50,10 @@ Public Class CheckSchedTasksTests
     End Sub
 
     <Fact>
-    Public Sub FailedTaskAndItsErrorCodeReachTheHostLog()
+    Public Sub StartedByTheServiceAFailedTaskReachesLoggingAndNotification()
         Tasks(-1, 5, 60, 0) ' the run lands a second after the service starts the check
-        Dim Received = RunOnTimer(Check("none", 3, True), "Log2DB CheckSchedTasks 2 ")
-        Assert.Contains(" | SchedTaskName=pluginsii-test #1 ErrorCode=5", Received.First(Function(c) c.StartsWith("Log2DB")))
+        Dim Found = RunOnTimer(Check("none", "CheckSeconds=3", "LoggingEnabled=True", "NotifyEnabled=True"), "Scheduled Task: pluginsii-test #1 failed")
+        Assert.Contains("Actually logging: ", Found(0))
+        Assert.Contains(" - CheckSchedTasks: CRITICAL", Found(1))
     End Sub
 End Class

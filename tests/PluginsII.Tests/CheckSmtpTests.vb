@@ -17,8 +17,7 @@ Public Class CheckSmtpTests
     Private Shared Function Check(ByVal Server As String) As PluginMGMT.Check_Plugin
         Check = Load("CheckSmtp", "017_HMPlugin")
         Assert.True(clsFeatureLockUnlock.CheckFeature(Check.Name))
-        Configure(Check, "<SmtpServer>" & Server & "</SmtpServer><EmailFrom>pelvenia@localhost</EmailFrom><EmailTo>pluginsii@localhost</EmailTo>" &
-                  "<SMTPAuthenticated>False</SMTPAuthenticated><SMTPAuthUsername></SMTPAuthUsername><SMTPAuthPassword></SMTPAuthPassword>")
+        Configure(Check, "SmtpServer=" & Server, "EmailFrom=pelvenia@localhost", "EmailTo=pluginsii@localhost", "Hostname=pluginsii")
         Check.CheckNow()
     End Function
 
@@ -27,7 +26,13 @@ Public Class CheckSmtpTests
         Dim Plugin = Check("127.0.0.1")
         Assert.Equal(0, Plugin.LastStatus)
         Assert.Equal("Mail sent through SMTP server: 127.0.0.1", Plugin.LastStatusDetails)
-        Assert.Contains("Subject: PelveNia CheckSmtp test from pluginsii", IO.File.ReadAllText("/var/lib/pelvenia-smtp/mail/mailbox"))
+        Dim Mailbox As String = ""
+        For Wait As Integer = 1 To 100 ' exim delivers in the background
+            If IO.File.Exists("/var/lib/pelvenia-smtp/mail/mailbox") Then Mailbox = IO.File.ReadAllText("/var/lib/pelvenia-smtp/mail/mailbox")
+            If Mailbox.Contains("Subject: PelveNia CheckSmtp test from pluginsii") Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Contains("Subject: PelveNia CheckSmtp test from pluginsii", Mailbox)
     End Sub
 
     <Fact>

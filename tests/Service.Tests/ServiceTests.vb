@@ -54,13 +54,22 @@ Public Class ServiceTests
         End Try
     End Sub
 
+    Private Shared Function WaitForText(ByVal FileName As String, ByVal Text As String) As String
+        For i As Integer = 1 To 100
+            If File.Exists(FileName) AndAlso File.ReadAllText(FileName).Contains(Text) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return IIf(File.Exists(FileName), File.ReadAllText(FileName), "")
+    End Function
+
     <Fact>
-    Public Sub S3_AFailureIsNotifiedByLogFileEMailAndScript()
+    Public Sub S3_AFailureIsNotifiedByLogFileEMailNetSendAndScript()
         ServiceHost.Start()
         Dim Marker As String = Path.GetTempFileName() : File.Delete(Marker)
         Dim Script As String = Path.GetTempFileName()
         File.WriteAllText(Script, "echo ""$1"" > " & Marker & vbLf)
-        Dim Subject As String = "host - CheckDisk" & Guid.NewGuid.ToString("N") & ": CRITICAL"
+        Dim CheckName As String = "CheckDisk" & Guid.NewGuid.ToString("N")
+        Dim Subject As String = "host - " & CheckName & ": CRITICAL"
         With PelveNia.ProcessNotification.NotifProcEngObj
             .Rule = 1
             .LoggingFile = Path.GetTempFileName()
@@ -70,24 +79,57 @@ Public Class ServiceTests
             .SMTPServer = "127.0.0.1"
             .ReceiverAddress = "administrator@localhost"
         End With
+        With PelveNia.ProcessNotification.NETSENDNotifObj
+            .Enabled = True
+            .ReceiverAddress = "adminpc"
+        End With
         With PelveNia.ProcessNotification.ScriptNotifObj
             .Enabled = True
             .ScriptPath = "/bin/sh"
             .ScriptArguments = Script & " %S %M"
         End With
         Try
-            Reflection.Assembly.GetEntryAssembly.GetType("PelveNia.ProcessNotification").GetMethod("ProcessNotificationEngine").Invoke(Nothing, New Object() {"host", Subject.Substring(7, Subject.Length - 17), 2, 2, Now, "disk / is full", False})
+            ' The plug-ins' own join: <entry assembly>.ProcessNotification by reflection.
+            Reflection.Assembly.GetEntryAssembly.GetType("PelveNia.ProcessNotification").GetMethod("ProcessNotificationEngine").Invoke(Nothing, New Object() {"host", CheckName, 2, 2, Now, CheckName & " disk / is full", False})
             Assert.Contains(Subject, File.ReadAllText(PelveNia.ProcessNotification.NotifProcEngObj.LoggingFile))
             Assert.Equal(Subject, File.ReadAllText(Marker).Trim())
-            Dim Mailbox As String = "/var/lib/pelvenia-smtp/mail/mailbox"
-            For i As Integer = 1 To 100
-                If File.Exists(Mailbox) AndAlso File.ReadAllText(Mailbox).Contains(Subject) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
-            Assert.Contains("Subject: " & Subject, File.ReadAllText(Mailbox))
+            Assert.Contains("Subject: " & Subject, WaitForText("/var/lib/pelvenia-smtp/mail/mailbox", Subject))
+            Assert.Contains("adminpc" & vbTab & CheckName & " disk / is full", WaitForText("/var/lib/pelvenia-outside/netsend-messages.txt", CheckName))
         Finally
             PelveNia.ProcessNotification.EmailNotifObj.LoadDefaultParameters()
+            PelveNia.ProcessNotification.NETSENDNotifObj.LoadDefaultParameters()
             PelveNia.ProcessNotification.ScriptNotifObj.LoadDefaultParameters()
+            PelveNia.ProcessNotification.NotifProcEngObj.LoadDefaultParameters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub S3_AFailureIsNotifiedBySMSThroughTheGatewayBehindTheProxy()
+        ServiceHost.Start()
+        Dim Key As String = "HKLM\SOFTWARE\PelveNia\CheckForUpdate\"
+        Dim OldAddress As String = "", OldPort As String = ""
+        RegistryFunctions.ReadValue(Key & "ProxyAddress", OldAddress)
+        RegistryFunctions.ReadValue(Key & "ProxyPort", OldPort)
+        RegistryFunctions.WriteStringValue(Key & "ProxyAddress", "127.0.0.1")
+        RegistryFunctions.WriteStringValue(Key & "ProxyPort", "3128")
+        Dim CheckName As String = "CheckDisk" & Guid.NewGuid.ToString("N")
+        Try
+            ' The notifier reads the proxy when the service creates it.
+            PelveNia.ProcessNotification.SMSNotifObj = New Notifications.NotifClasses.SMS
+            With PelveNia.ProcessNotification.SMSNotifObj
+                .Enabled = True
+                .SMSUsername = "pelvenia"
+                .SMSPassword = "sms-secret"
+                .SMSAPIID = "3141592"
+                .SMSReceiverNumber = "4915550001"
+            End With
+            PelveNia.ProcessNotification.NotifProcEngObj.Rule = 1
+            Reflection.Assembly.GetEntryAssembly.GetType("PelveNia.ProcessNotification").GetMethod("ProcessNotificationEngineSMS").Invoke(Nothing, New Object() {"host", CheckName, 2, 2, Now, "disk / is full", False})
+            Assert.Contains("4915550001" & vbTab & "host - " & CheckName & ": CRITICAL disk / is full", WaitForText("/var/lib/pelvenia-outside/sms-messages.txt", CheckName))
+        Finally
+            RegistryFunctions.WriteStringValue(Key & "ProxyAddress", OldAddress)
+            RegistryFunctions.WriteStringValue(Key & "ProxyPort", OldPort)
+            PelveNia.ProcessNotification.SMSNotifObj = New Notifications.NotifClasses.SMS
             PelveNia.ProcessNotification.NotifProcEngObj.LoadDefaultParameters()
         End Try
     End Sub
