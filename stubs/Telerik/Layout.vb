@@ -184,12 +184,19 @@ Namespace Telerik.WebControls
     Inherits Panel
   End Class
 
-  <ParseChildren(False), PersistChildren(True)> _
+  ' Its controls come from the ContentTemplate, so the page reaches them with FindControl.
+  <ParseChildren(True), PersistChildren(False)> _
   Public Class RadDockableObject
     Inherits Panel
     Implements INamingContainer
     Public Property Text As String = ""
     Public Property Title As String = ""
+    <PersistenceMode(PersistenceMode.InnerProperty), TemplateContainer(GetType(RadDockableObject))> _
+    Public Property ContentTemplate As ITemplate
+    Protected Overrides Sub OnInit(ByVal e As EventArgs)
+      MyBase.OnInit(e)
+      If ContentTemplate IsNot Nothing Then ContentTemplate.InstantiateIn(Me)
+    End Sub
     Protected Overrides Sub RenderContents(ByVal writer As HtmlTextWriter)
       Dim caption As String = If(Title <> "", Title, Text)
       If caption <> "" Then writer.Write("<div class=""RadDockTitle""><b>" & HttpUtility.HtmlEncode(caption) & "</b></div>")

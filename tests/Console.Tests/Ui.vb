@@ -7,6 +7,7 @@ Imports System.Threading
 Module Ui
     Private ReadOnly Ready As New ManualResetEvent(False)
     Private Invoker As Control
+    Private Failure As Exception
     Public ReadOnly Messages As New List(Of String)
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
@@ -18,6 +19,7 @@ Module Ui
                                 Dim closer As New System.Windows.Forms.Timer With {.Interval = 100}
                                 AddHandler closer.Tick, AddressOf AnswerMessageBoxes
                                 closer.Start()
+                                AddHandler Application.ThreadException, Sub(sender, e) Failure = e.Exception
                                 Ready.Set()
                                 AppDomain.CurrentDomain.ExecuteAssembly(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Interface.exe"))
                             End Sub)
@@ -43,15 +45,15 @@ Module Ui
         SyncLock Ready
             If Invoker Is Nothing Then Start()
         End SyncLock
-        Dim err As Exception = Nothing
+        Failure = Nothing
         Invoker.Invoke(Sub()
                            Try
                                action()
                            Catch ex As Exception
-                               err = ex
+                               Failure = ex
                            End Try
                        End Sub)
-        If err IsNot Nothing Then Throw New Exception("On the UI thread: " & err.ToString(), err)
+        If Failure IsNot Nothing Then Throw New Exception("On the UI thread, after the messages [" & String.Join(" | ", Messages) & "]: " & Failure.ToString(), Failure)
     End Sub
 
     Public Function LastMessage() As String

@@ -4,15 +4,10 @@ Imports PelveNia.Common
 ' 0 when it succeeds, 2 when it fails. The Free edition refuses the check, so each test sets the
 ' edition itself, as the licence would.
 Public Class CheckMSSQLTests
-    Implements IDisposable
+    Inherits LiteEdition
 
     Public Sub New()
-        Assert.False(clsFeatureLockUnlock.CheckFeature("CheckMSSQL"))
-        clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Lite
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
+        MyBase.New("CheckMSSQL")
     End Sub
 
     Private Shared Function Check(ByVal Password As String, ParamArray Settings() As String) As PluginMGMT.Check_Plugin

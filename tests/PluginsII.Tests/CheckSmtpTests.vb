@@ -3,15 +3,10 @@ Imports PelveNia.Common
 ' P8 CheckSmtp (017): a test mail through the SMTP server on 127.0.0.1 (exim4, tools/peers.sh);
 ' 0 when sent, 2 on error. The Free edition refuses the check, so each test sets the edition itself.
 Public Class CheckSmtpTests
-    Implements IDisposable
+    Inherits LiteEdition
 
     Public Sub New()
-        Assert.False(clsFeatureLockUnlock.CheckFeature("CheckSmtp"))
-        clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Lite
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
+        MyBase.New("CheckSmtp")
     End Sub
 
     Private Shared Function Check(ByVal Server As String) As PluginMGMT.Check_Plugin
