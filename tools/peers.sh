@@ -6,6 +6,7 @@ cd "$(dirname "$0")/.."
 # dovecot-pop3d on 127.0.0.1:110, user pelvenia / password pelvenia, Maildir under /var/lib/pelvenia-pop3.
 if ! ss -ltn | grep -q '127.0.0.1:110 '; then
   D=/var/lib/pelvenia-pop3; M=$D/mail/pelvenia/Maildir
+  ss -ltn | grep -q '0.0.0.0:110 ' && service dovecot stop >/dev/null 2>&1 # Debian's own instance holds port 110
   mkdir -p $D $M/new $M/cur $M/tmp
   cat > $D/dovecot.conf <<CONF
 protocols = pop3

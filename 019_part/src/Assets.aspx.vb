@@ -143,7 +143,7 @@ Public Class Assets
 
 
     'Handler for Additional Assets Grid
-    Protected Sub gvAdditionalAssets_ItemCommand(ByVal source As Object, ByVal e As Telerik.WebControls.GridCommandEventArgs) Handles gvAssets.ItemCommand
+    Protected Sub gvAdditionalAssets_ItemCommand(ByVal source As Object, ByVal e As Telerik.WebControls.GridCommandEventArgs) Handles gvAdditionalAssets.ItemCommand
         Dim Category As String = ""
 
         Select Case e.CommandName

@@ -16,7 +16,6 @@ Namespace Telerik.WebControls
   ' A column of the grid; the column classes below keep the DataGrid column that does the work.
   Public Interface GridColumn
     Property UniqueName() As String
-    Property Visible() As Boolean
   End Interface
 
   Public Interface IGridEditableColumn
@@ -55,14 +54,6 @@ Namespace Telerik.WebControls
         _name = value
       End Set
     End Property
-    Public Overloads Property Visible() As Boolean Implements GridColumn.Visible
-      Get
-        Return MyBase.Visible
-      End Get
-      Set(ByVal value As Boolean)
-        MyBase.Visible = value
-      End Set
-    End Property
     Public ReadOnly Property IsEditable() As Boolean Implements IGridEditableColumn.IsEditable
       Get
         Return Not [ReadOnly]
@@ -75,14 +66,6 @@ Namespace Telerik.WebControls
     Implements GridColumn, IGridEditableColumn
     Public Property UniqueName() As String Implements GridColumn.UniqueName
     Public Property DataField As String
-    Public Overloads Property Visible() As Boolean Implements GridColumn.Visible
-      Get
-        Return MyBase.Visible
-      End Get
-      Set(ByVal value As Boolean)
-        MyBase.Visible = value
-      End Set
-    End Property
     Public ReadOnly Property IsEditable() As Boolean Implements IGridEditableColumn.IsEditable
       Get
         Return EditItemTemplate IsNot Nothing
@@ -96,28 +79,12 @@ Namespace Telerik.WebControls
     Public Property UniqueName() As String Implements GridColumn.UniqueName
     Public Property ConfirmText As String
     Public Property ImageUrl As String
-    Public Overloads Property Visible() As Boolean Implements GridColumn.Visible
-      Get
-        Return MyBase.Visible
-      End Get
-      Set(ByVal value As Boolean)
-        MyBase.Visible = value
-      End Set
-    End Property
   End Class
 
   Public Class GridEditCommandColumn
     Inherits EditCommandColumn
     Implements GridColumn
     Public Property UniqueName() As String Implements GridColumn.UniqueName
-    Public Overloads Property Visible() As Boolean Implements GridColumn.Visible
-      Get
-        Return MyBase.Visible
-      End Get
-      Set(ByVal value As Boolean)
-        MyBase.Visible = value
-      End Set
-    End Property
     Public Sub New()
       EditText = "Edit" : UpdateText = "Update" : CancelText = "Cancel"
     End Sub
@@ -127,14 +94,6 @@ Namespace Telerik.WebControls
     Inherits HyperLinkColumn
     Implements GridColumn
     Public Property UniqueName() As String Implements GridColumn.UniqueName
-    Public Overloads Property Visible() As Boolean Implements GridColumn.Visible
-      Get
-        Return MyBase.Visible
-      End Get
-      Set(ByVal value As Boolean)
-        MyBase.Visible = value
-      End Set
-    End Property
   End Class
 
   ' A column the grid made itself from the data (AutoGenerateColumns).
@@ -151,7 +110,7 @@ Namespace Telerik.WebControls
       Set(ByVal value As String)
       End Set
     End Property
-    Public Property Visible() As Boolean Implements GridColumn.Visible
+    Public Property Visible() As Boolean
       Get
         Return _column.Visible
       End Get
@@ -278,11 +237,11 @@ Namespace Telerik.WebControls
 
   Public Class GridColumnCreatedEventArgs
     Inherits EventArgs
-    Private _column As GridColumn
-    Public Sub New(ByVal column As GridColumn)
+    Private _column As GridAutoColumn
+    Public Sub New(ByVal column As GridAutoColumn)
       _column = column
     End Sub
-    Public ReadOnly Property Column() As GridColumn
+    Public ReadOnly Property Column() As GridAutoColumn
       Get
         Return _column
       End Get

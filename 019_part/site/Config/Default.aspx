@@ -22,7 +22,7 @@
         <asp:ImageButton ID="btnGraph" runat="server" ImageUrl="~/App_Themes/Theme1/Images/blue.gif" AlternateText="Chart" ToolTip="Show as chart" CommandArgument="Notification" OnClick="btnGraph_Click" />
 
         <asp:Panel ID="pnlGrid" runat="server" ScrollBars="Auto">
-          <rad:RadGrid ID="gvNotification" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvNotification_PageIndexChanged" OnSortCommand="gvNotification_SortCommand"RadDockNotifications0>
+          <rad:RadGrid ID="gvNotification" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvNotification_PageIndexChanged" OnSortCommand="gvNotification_SortCommand">
             <MasterTableView DataKeyNames="HostName"><Columns>
               <rad:GridBoundColumn DataField="HostName" HeaderText="Host" SortExpression="HostName" />
               <rad:GridBoundColumn DataField="PluginName" HeaderText="Plugin" SortExpression="PluginName" />
@@ -31,7 +31,7 @@
             </Columns></MasterTableView>
           </rad:RadGrid>
         </asp:Panel>
-        <rad:RadChart ID="chartNotification" runat="server" />
+        <rad:RadChart ID="chartNotification" runat="server"><ChartSeriesCollection><rad:ChartSeries Name="Critical" Type="Bar" /><rad:ChartSeries Name="Warning" Type="Bar" /><rad:ChartSeries Name="Information" Type="Bar" /></ChartSeriesCollection></rad:RadChart>
       </ContentTemplate></rad:RadDockableObject>
       <rad:RadDockableObject ID="RadDockStatistics" runat="server" Title="Statistics"><ContentTemplate>
         <asp:ImageButton ID="btnGrid" runat="server" ImageUrl="~/App_Themes/Theme1/Images/view.ico" AlternateText="Grid" ToolTip="Show as grid" CommandArgument="Statistics" OnClick="btnGrid_Click" />
@@ -40,20 +40,20 @@
           <asp:ListItem Text="CPU" Value="CPU" /><asp:ListItem Text="Network" Value="NETWORK" /><asp:ListItem Text="RAM" Value="RAM" /><asp:ListItem Text="Disk" Value="DISK" />
         </rad:RadComboBox>
         <asp:Panel ID="pnlGrid" runat="server" ScrollBars="Auto">
-          <rad:RadGrid ID="gvStatistics" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="true" OnPageIndexChanged="gvStatistics_PageIndexChanged" OnSortCommand="gvStatistics_SortCommand"RadDockStatistics0>
+          <rad:RadGrid ID="gvStatistics" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="true" OnPageIndexChanged="gvStatistics_PageIndexChanged" OnSortCommand="gvStatistics_SortCommand" OnColumnCreated="gvStatistics_ColumnCreated">
             <MasterTableView DataKeyNames=""><Columns>
 
             </Columns></MasterTableView>
           </rad:RadGrid>
         </asp:Panel>
-        <rad:RadChart ID="chartStatistics" runat="server" />
+        <rad:RadChart ID="chartStatistics" runat="server"><ChartSeriesCollection><rad:ChartSeries Name="Statistics" Type="Bar" /></ChartSeriesCollection></rad:RadChart>
       </ContentTemplate></rad:RadDockableObject>
       <rad:RadDockableObject ID="RadDockSoftware" runat="server" Title="Software"><ContentTemplate>
         <asp:ImageButton ID="btnGrid" runat="server" ImageUrl="~/App_Themes/Theme1/Images/view.ico" AlternateText="Grid" ToolTip="Show as grid" CommandArgument="Software" OnClick="btnGrid_Click" />
         <asp:ImageButton ID="btnGraph" runat="server" ImageUrl="~/App_Themes/Theme1/Images/blue.gif" AlternateText="Chart" ToolTip="Show as chart" CommandArgument="Software" OnClick="btnGraph_Click" />
         <asp:TextBox ID="txtSoftwareSearch" runat="server" /><asp:ImageButton ID="btnSoftwareSearch" runat="server" ImageUrl="~/App_Themes/Theme1/Images/search.gif" AlternateText="Search" OnClick="btnSoftwareSearch_Click" />
         <asp:Panel ID="pnlGrid" runat="server" ScrollBars="Auto">
-          <rad:RadGrid ID="gvSoftware" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvSoftware_PageIndexChanged" OnSortCommand="gvSoftware_SortCommand"RadDockSoftware0>
+          <rad:RadGrid ID="gvSoftware" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvSoftware_PageIndexChanged" OnSortCommand="gvSoftware_SortCommand">
             <MasterTableView DataKeyNames="HostName"><Columns>
               <rad:GridBoundColumn DataField="HostName" HeaderText="Host" SortExpression="HostName" />
               <rad:GridBoundColumn DataField="SWName" HeaderText="Software" SortExpression="SWName" />
@@ -61,21 +61,21 @@
             </Columns></MasterTableView>
           </rad:RadGrid>
         </asp:Panel>
-        <rad:RadChart ID="chartSoftware" runat="server" />
+        <rad:RadChart ID="chartSoftware" runat="server"><ChartSeriesCollection><rad:ChartSeries Name="Software" Type="Bar" /></ChartSeriesCollection></rad:RadChart>
       </ContentTemplate></rad:RadDockableObject>
       <rad:RadDockableObject ID="RadDockPlugins" runat="server" Title="Plugins"><ContentTemplate>
         <asp:ImageButton ID="btnGrid" runat="server" ImageUrl="~/App_Themes/Theme1/Images/view.ico" AlternateText="Grid" ToolTip="Show as grid" CommandArgument="Plugins" OnClick="btnGrid_Click" />
         <asp:ImageButton ID="btnGraph" runat="server" ImageUrl="~/App_Themes/Theme1/Images/blue.gif" AlternateText="Chart" ToolTip="Show as chart" CommandArgument="Plugins" OnClick="btnGraph_Click" />
 
         <asp:Panel ID="pnlGrid" runat="server" ScrollBars="Auto">
-          <rad:RadGrid ID="gvPlugins" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvPlugins_PageIndexChanged" OnSortCommand="gvPlugins_SortCommand"RadDockPlugins0>
+          <rad:RadGrid ID="gvPlugins" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvPlugins_PageIndexChanged" OnSortCommand="gvPlugins_SortCommand">
             <MasterTableView DataKeyNames="HostName"><Columns>
               <rad:GridBoundColumn DataField="HostName" HeaderText="Host" SortExpression="HostName" />
               <rad:GridBoundColumn DataField="PluginName" HeaderText="Plugin" SortExpression="PluginName" />
             </Columns></MasterTableView>
           </rad:RadGrid>
         </asp:Panel>
-        <rad:RadChart ID="chartPlugins" runat="server" />
+        <rad:RadChart ID="chartPlugins" runat="server"><ChartSeriesCollection><rad:ChartSeries Name="Plugins" Type="Bar" /></ChartSeriesCollection></rad:RadChart>
       </ContentTemplate></rad:RadDockableObject>
     </rad:RadDockingZone>
   </asp:Panel>
@@ -87,7 +87,7 @@
         <asp:ImageButton ID="btnGraph" runat="server" ImageUrl="~/App_Themes/Theme1/Images/blue.gif" AlternateText="Chart" ToolTip="Show as chart" CommandArgument="Services" OnClick="btnGraph_Click" />
 
         <asp:Panel ID="pnlGrid" runat="server" ScrollBars="Auto">
-          <rad:RadGrid ID="gvServices" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvServices_PageIndexChanged" OnSortCommand="gvServices_SortCommand"RadDockServices0>
+          <rad:RadGrid ID="gvServices" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvServices_PageIndexChanged" OnSortCommand="gvServices_SortCommand" OnItemCommand="gvServices_ItemCommand">
             <MasterTableView DataKeyNames="ID,HostName"><Columns>
               <rad:GridBoundColumn DataField="HostName" HeaderText="Host" SortExpression="HostName" />
               <rad:GridBoundColumn DataField="ServiceName" HeaderText="Service" SortExpression="ServiceName" />
@@ -96,7 +96,7 @@
             </Columns></MasterTableView>
           </rad:RadGrid>
         </asp:Panel>
-        <rad:RadChart ID="chartServices" runat="server" />
+        <rad:RadChart ID="chartServices" runat="server"><ChartSeriesCollection><rad:ChartSeries Name="Services" Type="Bar" /></ChartSeriesCollection></rad:RadChart>
       </ContentTemplate></rad:RadDockableObject>
       <rad:RadDockableObject ID="RadDockProcesses" runat="server" Title="Processes"><ContentTemplate>
         <asp:ImageButton ID="btnGrid" runat="server" ImageUrl="~/App_Themes/Theme1/Images/view.ico" AlternateText="Grid" ToolTip="Show as grid" CommandArgument="Process" OnClick="btnGrid_Click" />
@@ -106,7 +106,7 @@
         </rad:RadComboBox>
         <asp:TextBox ID="txtProcessSearch" runat="server" /><asp:ImageButton ID="btnProcessSearch" runat="server" ImageUrl="~/App_Themes/Theme1/Images/search.gif" AlternateText="Search" OnClick="btnProcessSearch_Click" />
         <asp:Panel ID="pnlGrid" runat="server" ScrollBars="Auto">
-          <rad:RadGrid ID="gvProcess" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvProcess_PageIndexChanged" OnSortCommand="gvProcess_SortCommand"RadDockProcesses0>
+          <rad:RadGrid ID="gvProcess" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvProcess_PageIndexChanged" OnSortCommand="gvProcess_SortCommand" OnItemCommand="gvProcess_ItemCommand">
             <MasterTableView DataKeyNames="ProcessID,HostName"><Columns>
               <rad:GridBoundColumn DataField="HostName" HeaderText="Host" SortExpression="HostName" />
               <rad:GridBoundColumn DataField="ProcessName" HeaderText="Process" SortExpression="ProcessName" />
@@ -115,14 +115,14 @@
             </Columns></MasterTableView>
           </rad:RadGrid>
         </asp:Panel>
-        <rad:RadChart ID="chartProcess" runat="server" />
+        <rad:RadChart ID="chartProcess" runat="server"><ChartSeriesCollection><rad:ChartSeries Name="Process" Type="Bar" /></ChartSeriesCollection></rad:RadChart>
       </ContentTemplate></rad:RadDockableObject>
       <rad:RadDockableObject ID="RadDockHardware" runat="server" Title="Hardware"><ContentTemplate>
         <asp:ImageButton ID="btnGrid" runat="server" ImageUrl="~/App_Themes/Theme1/Images/view.ico" AlternateText="Grid" ToolTip="Show as grid" CommandArgument="Hardware" OnClick="btnGrid_Click" />
         <asp:ImageButton ID="btnGraph" runat="server" ImageUrl="~/App_Themes/Theme1/Images/blue.gif" AlternateText="Chart" ToolTip="Show as chart" CommandArgument="Hardware" OnClick="btnGraph_Click" />
         <asp:TextBox ID="txtHardwareSearch" runat="server" /><asp:ImageButton ID="btnHardwareSearch" runat="server" ImageUrl="~/App_Themes/Theme1/Images/search.gif" AlternateText="Search" OnClick="btnHardwareSearch_Click" />
         <asp:Panel ID="pnlGrid" runat="server" ScrollBars="Auto">
-          <rad:RadGrid ID="gvHardware" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvHardware_PageIndexChanged" OnSortCommand="gvHardware_SortCommand"RadDockHardware0>
+          <rad:RadGrid ID="gvHardware" runat="server" AllowPaging="true" AllowSorting="true" AutoGenerateColumns="false" OnPageIndexChanged="gvHardware_PageIndexChanged" OnSortCommand="gvHardware_SortCommand">
             <MasterTableView DataKeyNames="HostName"><Columns>
               <rad:GridBoundColumn DataField="HostName" HeaderText="Host" SortExpression="HostName" />
               <rad:GridBoundColumn DataField="HWname" HeaderText="Hardware" SortExpression="HWname" />
@@ -131,7 +131,7 @@
             </Columns></MasterTableView>
           </rad:RadGrid>
         </asp:Panel>
-        <rad:RadChart ID="chartHardware" runat="server" />
+        <rad:RadChart ID="chartHardware" runat="server"><ChartSeriesCollection><rad:ChartSeries Name="Hardware" Type="Bar" /></ChartSeriesCollection></rad:RadChart>
       </ContentTemplate></rad:RadDockableObject>
       <rad:RadDockableObject ID="RadDockConfigure" runat="server" Title="Configure"><ContentTemplate>
         <div id="divMultipage" runat="server">

@@ -91,7 +91,7 @@
         </asp:View>
         <asp:View ID="viewRemoveClient" runat="server">
           <asp:Panel ID="pnlRemoveClientTreeView" runat="server">
-            <rad:RadTreeView ID="tvclients" runat="server" CheckBoxes="true" />
+            <rad:RadTreeView ID="tvclients" runat="server" CheckBoxes="true" ImagesBaseDir="~/App_Themes/Theme1/Images/" />
           </asp:Panel>
           <asp:Button ID="btnRemoveClient" runat="server" Text="Remove" />
         </asp:View>
