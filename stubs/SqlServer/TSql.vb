@@ -99,7 +99,13 @@ Public Module TSql
                 While j < n AndAlso (Char.IsLetterOrDigit(s(j)) OrElse s(j) = "_"c OrElse s(j) = "$"c) : j += 1 : End While
                 k = TokKind.Word
             ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso j < n AndAlso Char.IsDigit(s(j))) Then
-                While j < n AndAlso (Char.IsLetterOrDigit(s(j)) OrElse s(j) = "."c) : j += 1 : End While
+                ' A number ends at the first letter ("TOP 0convert(" is 0 then convert), but for 0x hex and 1e5.
+                Dim hex As Boolean = c = "0"c AndAlso j < n AndAlso (s(j) = "x"c OrElse s(j) = "X"c)
+                If hex Then j += 1
+                While j < n AndAlso (Char.IsDigit(s(j)) OrElse s(j) = "."c OrElse (hex AndAlso Uri.IsHexDigit(s(j))) OrElse
+                                     ((s(j) = "e"c OrElse s(j) = "E"c) AndAlso j + 1 < n AndAlso Char.IsDigit(s(j + 1))))
+                    j += 1
+                End While
                 k = TokKind.Num
             ElseIf c = "@"c OrElse c = "#"c Then
                 While j < n AndAlso (Char.IsLetterOrDigit(s(j)) OrElse "_@#$".IndexOf(s(j)) >= 0) : j += 1 : End While

@@ -6,14 +6,28 @@ Imports PelveNia.Common
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
+<CollectionDefinition("Console")>
+Public Class ConsoleCollection
+    Implements ICollectionFixture(Of ConsoleRun)
+End Class
+
+Public Class ConsoleRun
+    Implements IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Stop()
+    End Sub
+End Class
+
 ' The console (026): its tray menu through Main (I1) and MainForm's pages (I2-I8), on display :99.
 ' The licence is refused here (Free edition); tests of locked jobs set the edition themselves.
+<Collection("Console")>
 Public Class ConsoleTests
     Implements IDisposable
 
     Private Shared ReadOnly MainModule As Type = GetType([Interface].MainForm).Assembly.GetType("Interface.Main")
     Private ReadOnly Forms As New List(Of Form)
     Private ReadOnly SavedConfigServer As Object = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\AddOn\ImportConfiguration", "ConfigServer", Nothing)
+    Private ReadOnly SavedNotification As Dictionary(Of String, Object) = Snapshot("SOFTWARE\PelveNia\Notification")
 
     Public Sub New()
         ' No running service is touched: the ServiceController stand-in reads a lock file of its own.
@@ -22,7 +36,7 @@ Public Class ConsoleTests
         ' Every plug-in category needs its tree icon (the installation registers them).
         Using plugins = Registry.LocalMachine.CreateSubKey("Software\PelveNia\Plugins"), icons = Registry.LocalMachine.CreateSubKey("Software\PelveNia\PluginCategoryIcon")
             For Each category As String In plugins.GetSubKeyNames()
-                icons.SetValue(category, "blank.png")
+                icons.SetValue(category, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Checks", "CategoryIcons", "blank.png"))
             Next
         End Using
     End Sub
@@ -35,8 +49,30 @@ Public Class ConsoleTests
                    Ui.SetMember(MainModule, "form1", Nothing)
                End Sub)
         clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
+        Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\PelveNia\Notification")
+            For Each name As String In key.GetValueNames()
+                If Not SavedNotification.ContainsKey(name) Then key.DeleteValue(name)
+            Next
+            For Each saved In SavedNotification
+                key.SetValue(saved.Key, saved.Value)
+            Next
+        End Using
         If SavedConfigServer IsNot Nothing Then Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\AddOn\ImportConfiguration", "ConfigServer", SavedConfigServer)
     End Sub
+
+    Private Shared Function Snapshot(path As String) As Dictionary(Of String, Object)
+        Using key = Registry.LocalMachine.CreateSubKey(path)
+            Return key.GetValueNames().ToDictionary(Function(n) n, Function(n) key.GetValue(n))
+        End Using
+    End Function
+
+    Private Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        For i As Integer = 1 To 100
+            If condition() Then Return True
+            Threading.Thread.Sleep(100)
+        Next
+        Return False
+    End Function
 
     Private Function Open() As [Interface].MainForm
         Dim f As [Interface].MainForm = Nothing
@@ -52,8 +88,11 @@ Public Class ConsoleTests
         Return CType(Ui.Member(f, name), T)
     End Function
 
+    ''' <summary>Opens the navigator panel that holds the tree (its button below), then picks the node.</summary>
     Private Shared Sub SelectNode(f As Form, tree As String, text As String)
         Dim tv As TreeView = Ctl(Of TreeView)(f, tree)
+        Dim panel As Control = tv.Parent.Parent
+        If Not panel.Visible Then panel.Parent.Controls.OfType(Of Button)().First(Function(b) b.Text = panel.Text).PerformClick()
         tv.SelectedNode = tv.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = text)
     End Sub
 
@@ -113,5 +152,170 @@ Public Class ConsoleTests
                 run?.DeleteValue("PelveNia", False)
             End Using
         End Try
+    End Sub
+    <Fact>
+    Public Sub I3_EmailTestButtonSendsThroughTheSmtpServer()
+        Dim f = Open()
+        Dim receiver As String = "console-" & Guid.NewGuid().ToString("N") & "@localhost"
+        Ui.Run(Sub()
+                   SelectNode(f, "tvNotification", "E-Mail")
+                   Assert.Same(Page(f, 5), Shown(f))
+                   Ctl(Of EditBox)(f, "TxtSMTPServer").Text = "127.0.0.1"
+                   Ctl(Of EditBox)(f, "TxtTo").Text = receiver
+                   Ctl(Of UIButton)(f, "Button1").PerformClick()
+                   Assert.Equal("E-Mail Notification Test Completed Succesfully !", Ui.LastMessage())
+               End Sub)
+        Assert.True(WaitFor(Function() IO.File.ReadAllText("/var/lib/pelvenia-smtp/mail/mailbox").Contains(receiver)))
+    End Sub
+
+    <Fact>
+    Public Sub I3_EnabledEmailWithoutSmtpServerIsRefusedBeforeSending()
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvNotification", "E-Mail")
+                   Ctl(Of UICheckBox)(f, "EMailNotificationEnabled").Checked = True
+                   Ctl(Of EditBox)(f, "TxtSMTPServer").Text = " "
+                   Ctl(Of UIButton)(f, "Button1").PerformClick()
+                   Assert.Equal("Please enter the SMTP server for E-Mail notification !!", Ui.LastMessage())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub I3_OnlyRuleThreeTakesTheTimeoutAndTheRulesAreSavedWhenTheFormCloses()
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvGeneral", "Notification Rules")
+                   Assert.Same(Page(f, 7), Shown(f))
+                   Ctl(Of UIRadioButton)(f, "RadioButton44").Checked = True
+                   Assert.False(Ctl(Of UIComboBox)(f, "ComboBox1").Enabled)
+                   Ctl(Of UIRadioButton)(f, "RadioButton45").Checked = True
+                   Assert.True(Ctl(Of UIComboBox)(f, "ComboBox1").Enabled)
+                   Ctl(Of UIComboBox)(f, "ComboBox1").Text = "6 Hour"
+                   f.Close() ' "Do you want to save configuration ?" is answered Yes
+               End Sub)
+        Dim again = Open()
+        Ui.Run(Sub()
+                   Assert.True(Ctl(Of UIRadioButton)(again, "RadioButton45").Checked)
+                   Assert.Equal("6 Hour", Ctl(Of UIComboBox)(again, "ComboBox1").Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub I3_ScriptIsLockedInFreeAndItsTestRunsTheScriptInPro()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "console-tests-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim script As String = IO.Path.Combine(dir, "notify.sh")
+        IO.File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$1|$2"" > " & dir & "/out" & vbLf)
+        Process.Start("chmod", "+x " & script).WaitForExit()
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvNotification", "Script")
+                   Assert.Same(Page(f, 20), Shown(f))
+                   clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Pro
+                   SelectNode(f, "tvNotification", "E-Mail")
+                   SelectNode(f, "tvNotification", "Script")
+                   Assert.Same(Page(f, 3), Shown(f))
+                   Ctl(Of EditBox)(f, "ScriptNotificationPath").Text = script
+                   Ctl(Of EditBox)(f, "ScriptNotificationArguments").Text = "%S %M"
+                   Ctl(Of UIButton)(f, "TestScriptNotification").PerformClick()
+                   Assert.Equal("Script Notification Test Completed Succesfully !", Ui.LastMessage())
+               End Sub)
+        Assert.StartsWith("PelveNia Notification|Test message generated at: ", IO.File.ReadAllText(dir & "/out"))
+    End Sub
+
+    <Fact>
+    Public Sub I4_CheckNowShowsThePluginStatusAndItsNotificationsGoThroughTheConsole()
+        Dim dll As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../012_HMPlugin/src/bin/Debug/net48/CheckNetwork.dll"))
+        Dim log As String = IO.Path.GetTempFileName()
+        Using key = Registry.LocalMachine.CreateSubKey("Software\PelveNia\Plugins\ConsoleTests")
+            key.SetValue("CheckNetwork", dll)
+        End Using
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\Notification", "NotificationRule", "1")
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\Notification", "NotificationTimeOut", "3 Hour")
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\Notification", "LoggingFile", log)
+        Try
+            Registry.SetValue("HKEY_LOCAL_MACHINE\Software\PelveNia\PluginCategoryIcon", "consoletests", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Checks", "CategoryIcons", "blank.png"))
+            Dim f = Open()
+            Ui.Run(Sub()
+                       SelectNode(f, "tvPlugin", "consoletests Plugins")
+                       Dim tv As TreeView = Ctl(Of TreeView)(f, "tvPlugin")
+                       Dim category As TreeNode = tv.SelectedNode
+                       Assert.Same(Page(f, 12), Shown(f))
+                       tv.SelectedNode = category.Nodes(0)
+                       Assert.Same(Page(f, 8), Shown(f))
+                       Assert.Equal("CheckNetwork", Ctl(Of UIGroupBox)(f, "GroupBox2").Text)
+                       Ctl(Of UIButton)(f, "Button6").PerformClick()
+                       Assert.NotEqual("", Ctl(Of EditBox)(f, "lblCheckDetails").Text)
+                       Assert.Equal(Now.Date, CDate(Ctl(Of Label)(f, "Label6").Text).Date)
+                       ' A plug-in notifies through the entry assembly's module, as in the service.
+                       Reflection.Assembly.GetEntryAssembly().GetType("Interface.ProcessNotification").GetMethod("ProcessNotificationEngine").Invoke(Nothing, New Object() {"host", "CheckNetwork", 2, 0, Now, "network down", False})
+                   End Sub)
+            Assert.Contains("host - CheckNetwork: CRITICAL", IO.File.ReadAllText(log))
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree("Software\PelveNia\Plugins\ConsoleTests", False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub I5_ExportThenImportRestoresTheSettings()
+        Dim file As String = IO.Path.GetTempFileName()
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvGeneral", "Import/Export")
+                   Assert.Same(Page(f, 6), Shown(f))
+                   Ctl(Of EditBox)(f, "TxtFromName").Text = "Exported sender"
+                   Ui.CallMember(f, "GET_EMailNotificationValues")
+                   Ctl(Of UICheckBox)(f, "ImpExp5").Checked = True
+                   Ui.CallMember(f, "Export", file) ' Execute in Export asks SaveFileDialog2 for this name
+                   Ctl(Of EditBox)(f, "TxtFromName").Text = "Changed sender"
+                   Ui.CallMember(f, "GET_EMailNotificationValues")
+
+                   Ui.SetMember(f, "ImportFile", file)
+                   Ctl(Of UIRadioButton)(f, "RadioButton2").Checked = True ' ticks what the file holds
+                   Assert.True(Ctl(Of UICheckBox)(f, "ImpExp5").Checked)
+                   Assert.False(Ctl(Of UICheckBox)(f, "ImpExp2").Checked)
+                   Ctl(Of UIButton)(f, "Button9").PerformClick()
+                   Assert.Equal("Import complete", Ui.LastMessage())
+                   Assert.Equal("Exported sender", Ctl(Of EditBox)(f, "TxtFromName").Text)
+               End Sub)
+        Assert.Equal("Exported sender", Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\Notification", "SMTPSenderName", Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub I7_RegistrationIsRefusedAndTheEditionStaysFree()
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvGeneral", "Registration")
+                   Assert.Same(Page(f, 18), Shown(f))
+                   Assert.False(Ctl(Of UIButton)(f, "btnRegistrationSubmit").Enabled)
+                   Ctl(Of UIButton)(f, "btnIAgree").PerformClick()
+                   Ctl(Of EditBox)(f, "txtRegistrationCompanyName").Text = "Company"
+                   Ctl(Of EditBox)(f, "txtRegistrationEmail").Text = "admin@localhost"
+                   Ctl(Of EditBox)(f, "txtRegistrationKey1").Text = "KEY1"
+                   Ctl(Of EditBox)(f, "txtRegistrationKey2").Text = "KEY2"
+                   Dim before As Integer = Ui.Messages.Count
+                   Ctl(Of UIButton)(f, "btnRegistrationSubmit").PerformClick()
+                   Assert.True(Ui.Messages.Count > before)
+                   Assert.DoesNotContain("Thank you for registring with PelveNia !!", Ui.Messages.Skip(before))
+                   Assert.False(clsFeatureLockUnlock.CheckFeature("SCRIPT"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub I8_AssetManagementIsLockedInFreeAndItsHardwareGridShowsRowsInPro()
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvAddOn", "Asset MGMT")
+                   Assert.Same(Page(f, 20), Shown(f))
+                   clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Pro
+                   Ui.SetMember(f, "IsLiceanceValid", True) ' the three asset pages show only with a valid licence
+                   SelectNode(f, "tvAddOn", "VNC")
+                   Assert.Same(Page(f, 10), Shown(f))
+                   SelectNode(f, "tvAddOn", "Asset MGMT")
+                   Dim tab As UITab = Ctl(Of UITab)(f, "TabControl1")
+                   Assert.Equal({Page(f, 14), Page(f, 15), Page(f, 16)}, tab.TabPages.Cast(Of TabPage)())
+                   tab.SelectedTab = Page(f, 16)
+                   Assert.True(Ctl(Of Janus.Windows.GridEX.GridEX)(f, "dgHardware").Rows.Count > 0)
+               End Sub)
     End Sub
 End Class

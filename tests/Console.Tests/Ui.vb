@@ -56,6 +56,15 @@ Module Ui
         If Failure IsNot Nothing Then Throw New Exception("On the UI thread, after the messages [" & String.Join(" | ", Messages) & "]: " & Failure.ToString(), Failure)
     End Sub
 
+    ''' <summary>Ends Sub Main's message loop (the tray icon goes), so the test AppDomain can unload.</summary>
+    Public Sub [Stop]()
+        If Invoker Is Nothing Then Exit Sub
+        Run(Sub()
+                CType(Member(GetType([Interface].MainForm).Assembly.GetType("Interface.Main"), "nfiIcon"), NotifyIcon).Visible = False
+                Application.ExitThread()
+            End Sub)
+    End Sub
+
     Public Function LastMessage() As String
         SyncLock Messages
             Return If(Messages.Count = 0, "", Messages(Messages.Count - 1))

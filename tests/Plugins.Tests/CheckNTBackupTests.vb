@@ -29,4 +29,13 @@ Public Class CheckNTBackupTests
         Plugin.CheckNow()
         Assert.Equal(1, Plugin.LastStatus)
     End Sub
+
+    <Fact>
+    Public Sub MissingFolderIsUnknown()
+        Dim Plugin = Load("CheckNTBackup", "005_HMPlugin")
+        Configure(Plugin, "Path=" & Path.Combine(Folder, "absent"), "KeywordCount=1", "Keyword_0=error")
+        Plugin.CheckNow()
+        Assert.Equal(-1, Plugin.LastStatus)
+        Assert.Equal("Path for NTBackup is not exist: " & Path.Combine(Folder, "absent"), Plugin.LastStatusDetails)
+    End Sub
 End Class

@@ -11,6 +11,8 @@ Friend Module Site
     Public Const Root As String = "http://127.0.0.1/"
     Public Const SiteDir As String = "/var/lib/pelvenia-site/www/"
     Private ReadOnly _db As New Lazy(Of String)(AddressOf Prepare)
+    ''' <summary>The cookies a browser would keep (session, forms ticket) for every request.</summary>
+    Public ReadOnly Cookies As New CookieContainer
 
     Public ReadOnly Property Db As String
         Get
@@ -101,7 +103,9 @@ Friend Module Site
 
     Public Function [Get](ByVal url As String) As String
         Dim ready As String = Site.Db ' the site has its database before it is asked
-        Using r As New StreamReader(WebRequest.Create(Root & url).GetResponse().GetResponseStream())
+        Dim req As HttpWebRequest = CType(WebRequest.Create(Root & url), HttpWebRequest)
+        req.CookieContainer = Cookies
+        Using r As New StreamReader(req.GetResponse().GetResponseStream())
             Return r.ReadToEnd()
         End Using
     End Function
@@ -156,6 +160,7 @@ Friend Class PageForm
         If button <> "" Then data.Add(HttpUtility.UrlEncode(button) & "=x")
         Dim req As HttpWebRequest = CType(WebRequest.Create(Site.Root & Url), HttpWebRequest)
         req.Method = "POST"
+        req.CookieContainer = Site.Cookies
         req.ContentType = "application/x-www-form-urlencoded"
         Dim body As Byte() = System.Text.Encoding.UTF8.GetBytes(String.Join("&", data))
         req.GetRequestStream().Write(body, 0, body.Length)
