@@ -13,6 +13,7 @@ Partial Public Class MainForm
 
         SET_CheckForUpdateValues()
         SET_RegistrationInfo()
+        SetupConsoleModules()
 
         SET_EMailNotificationValues()
         SET_NETSENDNotificationValues()

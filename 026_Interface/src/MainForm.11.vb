@@ -393,6 +393,22 @@ vbCrLf + _
     End Function
 
     ''' <summary>
+    ''' Plug-ins and add-ons log, notify and fetch data through this program's Logging and
+    ''' ProcessNotification modules (found by reflection); they get the server and the saved
+    ''' notification settings here, as the service's worker gives them at its start.
+    ''' </summary>
+    Private Sub SetupConsoleModules()
+        Logging.LoggingEnabled = SetupLoggerService()
+        Main.objHMLogger = objHMLogger
+        Main.m_HostName = PelveNia.Common.clsGeneric.ReadHostName()
+        If Not ProcessNotification.NotifProcEngObj.ReadParameters() Then ProcessNotification.NotifProcEngObj.LoadDefaultParameters()
+        If Not ProcessNotification.EmailNotifObj.ReadParameters() Then ProcessNotification.EmailNotifObj.LoadDefaultParameters()
+        If Not ProcessNotification.SMSNotifObj.ReadParameters() Then ProcessNotification.SMSNotifObj.LoadDefaultParameters()
+        If Not ProcessNotification.NETSENDNotifObj.ReadParameters() Then ProcessNotification.NETSENDNotifObj.LoadDefaultParameters()
+        If Not ProcessNotification.ScriptNotifObj.ReadParameters() Then ProcessNotification.ScriptNotifObj.LoadDefaultParameters()
+    End Sub
+
+    ''' <summary>
     ''' Agreement is recorded only in the Tag and the button states, not persisted, so a later
     ''' refresh can ask again.
     ''' </summary>
@@ -585,23 +601,11 @@ vbCrLf + _
         PluginMgmtObj.plugins.item(PluginID).Configure()
     End Sub
 
-    ''' <summary>
-    ''' The plug-in logs and notifies through this program's Logging and ProcessNotification
-    ''' modules (found by reflection), which get the saved settings here as the service's worker
-    ''' gives them at its start.
-    ''' </summary>
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Me.Cursor = Cursors.WaitCursor
         Try
-            Logging.LoggingEnabled = SetupLoggerService()
-            Main.objHMLogger = objHMLogger
-            Main.m_HostName = PelveNia.Common.clsGeneric.ReadHostName()
-            If Not ProcessNotification.NotifProcEngObj.ReadParameters() Then ProcessNotification.NotifProcEngObj.LoadDefaultParameters()
-            If Not ProcessNotification.EmailNotifObj.ReadParameters() Then ProcessNotification.EmailNotifObj.LoadDefaultParameters()
-            If Not ProcessNotification.SMSNotifObj.ReadParameters() Then ProcessNotification.SMSNotifObj.LoadDefaultParameters()
-            If Not ProcessNotification.NETSENDNotifObj.ReadParameters() Then ProcessNotification.NETSENDNotifObj.LoadDefaultParameters()
-            If Not ProcessNotification.ScriptNotifObj.ReadParameters() Then ProcessNotification.ScriptNotifObj.LoadDefaultParameters()
-
+            ' Settings saved since the form opened count for this check too.
+            SetupConsoleModules()
             PluginMgmtObj.plugins.item(PluginID).CheckNow()
             SetCheckTABValues()
         Finally

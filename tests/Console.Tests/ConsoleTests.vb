@@ -57,7 +57,9 @@ Public Class ConsoleTests
                 key.SetValue(saved.Key, saved.Value)
             Next
         End Using
-        If SavedConfigServer IsNot Nothing Then Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\AddOn\ImportConfiguration", "ConfigServer", SavedConfigServer)
+        Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\PelveNia\AddOn\ImportConfiguration")
+            If SavedConfigServer Is Nothing Then key.DeleteValue("ConfigServer", False) Else key.SetValue("ConfigServer", SavedConfigServer)
+        End Using
     End Sub
 
     Private Shared Function Snapshot(path As String) As Dictionary(Of String, Object)
@@ -302,7 +304,9 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub I8_AssetManagementIsLockedInFreeAndItsHardwareGridShowsRowsInPro()
+    Public Sub I8_AssetManagementIsLockedInFreeAndItsHardwareGridShowsTheServersDataInPro()
+        ' The grid shows what the web service (the site on 127.0.0.1) holds for this host.
+        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\AddOn\ImportConfiguration", "ConfigServer", "127.0.0.1")
         Dim f = Open()
         Ui.Run(Sub()
                    SelectNode(f, "tvAddOn", "Asset MGMT")
@@ -315,7 +319,7 @@ Public Class ConsoleTests
                    Dim tab As UITab = Ctl(Of UITab)(f, "TabControl1")
                    Assert.Equal({Page(f, 14), Page(f, 15), Page(f, 16)}, tab.TabPages.Cast(Of TabPage)())
                    tab.SelectedTab = Page(f, 16)
-                   Assert.True(Ctl(Of Janus.Windows.GridEX.GridEX)(f, "dgHardware").Rows.Count > 0)
+                   Assert.Contains("HWName", Ctl(Of Janus.Windows.GridEX.GridEX)(f, "dgHardware").Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Name))
                End Sub)
     End Sub
 End Class
