@@ -126,8 +126,9 @@ getent group Administrators >/dev/null || groupadd Administrators
 id -nG root | grep -qw Administrators || gpasswd -a root Administrators >/dev/null
 # --- Xvfb :99 (console 026: WinForms tests and the tray) ---
 # An X server on display :99 for Interface.exe and tests/Console.Tests.
-if ! [ -e /tmp/.X11-unix/X99 ]; then
-  (Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 &)
+if ! pgrep -f '^Xvfb :99' >/dev/null; then
+  rm -f /tmp/.X99-lock /tmp/.X11-unix/X99
+  (setsid Xvfb :99 -screen 0 1024x768x24 >/dev/null 2>&1 < /dev/null &)
   for i in $(seq 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.1; done
 fi
 # --- outside services (stubs/OutsideServices) ---

@@ -633,5 +633,4 @@ vbCrLf + _
         CheckTaskItem_click(sender, e)
     End Sub
 
-
 End Class

@@ -27,12 +27,15 @@ Public Class ConsoleTests
     Private Shared ReadOnly MainModule As Type = GetType([Interface].MainForm).Assembly.GetType("Interface.Main")
     Private ReadOnly Forms As New List(Of Form)
     Private ReadOnly SavedConfigServer As Object = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\AddOn\ImportConfiguration", "ConfigServer", Nothing)
-    Private ReadOnly SavedNotification As Dictionary(Of String, Object) = Snapshot("SOFTWARE\PelveNia\Notification")
+    Private ReadOnly Saved As New Dictionary(Of String, Dictionary(Of String, Object)) From {
+        {"SOFTWARE\PelveNia\Notification", Snapshot("SOFTWARE\PelveNia\Notification")},
+        {"SOFTWARE\Microsoft\Windows\CurrentVersion\Run", Snapshot("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")},
+        {"SOFTWARE\PelveNia\CheckForUpdate", Snapshot("SOFTWARE\PelveNia\CheckForUpdate")}}
 
     Public Sub New()
         ' No running service is touched: the ServiceController stand-in reads a lock file of its own.
         Environment.SetEnvironmentVariable("PELVENIA_LOCK", IO.Path.Combine(IO.Path.GetTempPath(), "console-tests.lock"))
-        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\CheckForUpdate", "Enabled", "False")
+        RegWrite("HKLM\SOFTWARE\PelveNia\CheckForUpdate\Enabled", "False")
         ' Every plug-in category needs its tree icon (the installation registers them).
         Using plugins = Registry.LocalMachine.CreateSubKey("Software\PelveNia\Plugins"), icons = Registry.LocalMachine.CreateSubKey("Software\PelveNia\PluginCategoryIcon")
             For Each category As String In plugins.GetSubKeyNames()
@@ -49,14 +52,16 @@ Public Class ConsoleTests
                    Ui.SetMember(MainModule, "form1", Nothing)
                End Sub)
         clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Free
-        Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\PelveNia\Notification")
-            For Each name As String In key.GetValueNames()
-                If Not SavedNotification.ContainsKey(name) Then key.DeleteValue(name)
-            Next
-            For Each saved In SavedNotification
-                key.SetValue(saved.Key, saved.Value)
-            Next
-        End Using
+        For Each path In Saved
+            Using key = Registry.LocalMachine.CreateSubKey(path.Key)
+                For Each name As String In key.GetValueNames()
+                    If Not path.Value.ContainsKey(name) Then key.DeleteValue(name)
+                Next
+                For Each value In path.Value
+                    key.SetValue(value.Key, value.Value)
+                Next
+            End Using
+        Next
         Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\PelveNia\AddOn\ImportConfiguration")
             If SavedConfigServer Is Nothing Then key.DeleteValue("ConfigServer", False) Else key.SetValue("ConfigServer", SavedConfigServer)
         End Using
@@ -68,9 +73,17 @@ Public Class ConsoleTests
         End Using
     End Function
 
+    ' Settings are written as the console writes them (WScript.Shell, stubs/COM).
+    Private Shared Sub RegWrite(name As String, value As String)
+        CreateObject("WScript.Shell").RegWrite(name, value, "REG_SZ")
+    End Sub
+
     Private Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
         For i As Integer = 1 To 100
-            If condition() Then Return True
+            Try
+                If condition() Then Return True
+            Catch ex As IO.IOException ' the peer has not written its file yet
+            End Try
             Threading.Thread.Sleep(100)
         Next
         Return False
@@ -135,25 +148,19 @@ Public Class ConsoleTests
     <Fact>
     Public Sub I2_WebServiceTestReachesServerAndStartupOptionIsSavedAndReadBack()
         Dim f = Open()
-        Try
-            Ui.Run(Sub()
-                       SelectNode(f, "tvGeneral", "Web Service")
-                       Assert.Same(Page(f, 17), Shown(f))
-                       Ctl(Of EditBox)(f, "txtServerName").Text = "127.0.0.1"
-                       Ctl(Of UIButton)(f, "btnTestWebService").PerformClick()
-                       Assert.Equal("Test Connection successfull to web service !!", Ui.LastMessage())
+        Ui.Run(Sub()
+                   SelectNode(f, "tvGeneral", "Web Service")
+                   Assert.Same(Page(f, 17), Shown(f))
+                   Ctl(Of EditBox)(f, "txtServerName").Text = "127.0.0.1"
+                   Ctl(Of UIButton)(f, "btnTestWebService").PerformClick()
+                   Assert.Equal("Test Connection successfull to web service !!", Ui.LastMessage())
 
-                       Ctl(Of UICheckBox)(f, "StartUPCheckBox").Checked = True
-                       Ctl(Of UIButton)(f, "btnWebServiceSaveConfiguration").PerformClick()
-                   End Sub)
-            Assert.NotNull(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "PelveNia", Nothing))
-            Dim again = Open()
-            Ui.Run(Sub() Assert.True(Ctl(Of UICheckBox)(again, "StartUPCheckBox").Checked))
-        Finally
-            Using run = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
-                run?.DeleteValue("PelveNia", False)
-            End Using
-        End Try
+                   Ctl(Of UICheckBox)(f, "StartUPCheckBox").Checked = True
+                   Ctl(Of UIButton)(f, "btnWebServiceSaveConfiguration").PerformClick()
+               End Sub)
+        Assert.NotNull(Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "PelveNia", Nothing))
+        Dim again = Open()
+        Ui.Run(Sub() Assert.True(Ctl(Of UICheckBox)(again, "StartUPCheckBox").Checked))
     End Sub
     <Fact>
     Public Sub I3_EmailTestButtonSendsThroughTheSmtpServer()
@@ -168,6 +175,42 @@ Public Class ConsoleTests
                    Assert.Equal("E-Mail Notification Test Completed Succesfully !", Ui.LastMessage())
                End Sub)
         Assert.True(WaitFor(Function() IO.File.ReadAllText("/var/lib/pelvenia-smtp/mail/mailbox").Contains(receiver)))
+    End Sub
+
+    <Fact>
+    Public Sub I3_SmsTestButtonSendsThroughTheGatewayBehindTheProxy()
+        RegWrite("HKLM\SOFTWARE\PelveNia\CheckForUpdate\ProxyAddress", "127.0.0.1")
+        RegWrite("HKLM\SOFTWARE\PelveNia\CheckForUpdate\ProxyPort", "3128")
+        Dim receiver As String = "39" & (Now.Ticks Mod 100000000).ToString("00000000")
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvNotification", "SMS")
+                   Assert.Same(Page(f, 1), Shown(f))
+                   Ctl(Of EditBox)(f, "SMSNotificationUserName").Text = "pelvenia"
+                   Ctl(Of EditBox)(f, "SMSNotificationPassword").Text = "wrong"
+                   Ctl(Of EditBox)(f, "SMSNotificationAPIID").Text = "3141592"
+                   Ctl(Of EditBox)(f, "SMSNotificationReceiver").Text = receiver
+                   Ctl(Of UIButton)(f, "Button3").PerformClick()
+                   Assert.Equal("SMS Notification Test Failed !" & vbCrLf & "Authentication failed", Ui.LastMessage())
+                   Ctl(Of EditBox)(f, "SMSNotificationPassword").Text = "sms-secret"
+                   Ctl(Of UIButton)(f, "Button3").PerformClick()
+                   Assert.Equal("SMS Notification Test Completed Succesfully !", Ui.LastMessage())
+               End Sub)
+        Assert.Contains(receiver, IO.File.ReadAllText("/var/lib/pelvenia-outside/sms-messages.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub I3_NetSendTestButtonRunsTheNetCommand()
+        Dim receiver As String = "host" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim f = Open()
+        Ui.Run(Sub()
+                   SelectNode(f, "tvNotification", "NET SEND")
+                   Assert.Same(Page(f, 4), Shown(f))
+                   Ctl(Of EditBox)(f, "TextBox4").Text = receiver
+                   Ctl(Of UIButton)(f, "Button2").PerformClick()
+                   Assert.Equal("NETSEND Notification Test Completed Succesfully !", Ui.LastMessage())
+               End Sub)
+        Assert.True(WaitFor(Function() IO.File.ReadAllText("/var/lib/pelvenia-outside/netsend-messages.txt").Contains(receiver)))
     End Sub
 
     <Fact>
@@ -232,11 +275,11 @@ Public Class ConsoleTests
         Using key = Registry.LocalMachine.CreateSubKey("Software\PelveNia\Plugins\ConsoleTests")
             key.SetValue("CheckNetwork", dll)
         End Using
-        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\Notification", "NotificationRule", "1")
-        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\Notification", "NotificationTimeOut", "3 Hour")
-        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\Notification", "LoggingFile", log)
+        RegWrite("HKLM\SOFTWARE\PelveNia\Notification\NotificationRule", "1")
+        RegWrite("HKLM\SOFTWARE\PelveNia\Notification\NotificationTimeOut", "3 Hour")
+        RegWrite("HKLM\SOFTWARE\PelveNia\Notification\LoggingFile", log)
         Try
-            Registry.SetValue("HKEY_LOCAL_MACHINE\Software\PelveNia\PluginCategoryIcon", "consoletests", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Checks", "CategoryIcons", "blank.png"))
+            RegWrite("HKLM\Software\PelveNia\PluginCategoryIcon\consoletests", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Checks", "CategoryIcons", "blank.png"))
             Dim f = Open()
             Ui.Run(Sub()
                        SelectNode(f, "tvPlugin", "consoletests Plugins")
@@ -304,22 +347,23 @@ Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub I8_AssetManagementIsLockedInFreeAndItsHardwareGridShowsTheServersDataInPro()
-        ' The grid shows what the web service (the site on 127.0.0.1) holds for this host.
-        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\PelveNia\AddOn\ImportConfiguration", "ConfigServer", "127.0.0.1")
+    Public Sub I8_AddOnsAreLockedInFreeAndTheVncPageStartsAndStopsTheServerInPro()
         Dim f = Open()
         Ui.Run(Sub()
-                   SelectNode(f, "tvAddOn", "Asset MGMT")
+                   SelectNode(f, "tvAddOn", "VNC")
                    Assert.Same(Page(f, 20), Shown(f))
                    clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Pro
-                   Ui.SetMember(f, "IsLiceanceValid", True) ' the three asset pages show only with a valid licence
+                   SelectNode(f, "tvAddOn", "Asset MGMT")
                    SelectNode(f, "tvAddOn", "VNC")
                    Assert.Same(Page(f, 10), Shown(f))
-                   SelectNode(f, "tvAddOn", "Asset MGMT")
-                   Dim tab As UITab = Ctl(Of UITab)(f, "TabControl1")
-                   Assert.Equal({Page(f, 14), Page(f, 15), Page(f, 16)}, tab.TabPages.Cast(Of TabPage)())
-                   tab.SelectedTab = Page(f, 16)
-                   Assert.Contains("HWName", Ctl(Of Janus.Windows.GridEX.GridEX)(f, "dgHardware").Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.Name))
+                   Ctl(Of EditBox)(f, "txtVNCPassword").Text = "console"
+                   Ctl(Of UIButton)(f, "btnStartVNCServer").PerformClick()
+                   Assert.Equal("VNC Server started successfully !!", Ui.LastMessage())
+                   Dim pid As Integer = CInt(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "vnc.pid")))
+                   Assert.Equal("x11vnc", Process.GetProcessById(pid).ProcessName)
+                   Ctl(Of UIButton)(f, "btnStopVNCServer").PerformClick()
+                   Assert.Equal("VNC Server stopped successfully !!", Ui.LastMessage())
+                   Assert.False(IO.Directory.Exists("/proc/" & pid))
                End Sub)
     End Sub
 End Class

@@ -46,13 +46,14 @@ Module Ui
             If Invoker Is Nothing Then Start()
         End SyncLock
         Failure = Nothing
-        Invoker.Invoke(Sub()
-                           Try
-                               action()
-                           Catch ex As Exception
-                               Failure = ex
-                           End Try
-                       End Sub)
+        Dim done As IAsyncResult = Invoker.BeginInvoke(Sub()
+                                                           Try
+                                                               action()
+                                                           Catch ex As Exception
+                                                               Failure = ex
+                                                           End Try
+                                                       End Sub)
+        If Not done.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("The console did not answer within 2 minutes, after the messages [" & String.Join(" | ", Messages) & "]")
         If Failure IsNot Nothing Then Throw New Exception("On the UI thread, after the messages [" & String.Join(" | ", Messages) & "]: " & Failure.ToString(), Failure)
     End Sub
 
