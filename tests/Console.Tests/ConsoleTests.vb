@@ -366,4 +366,44 @@ Public Class ConsoleTests
                    Assert.False(IO.Directory.Exists("/proc/" & pid))
                End Sub)
     End Sub
+
+    ' The site on 127.0.0.1 with its database (Site.Db), and the console set to use it, as the service is.
+    Private Shared Sub UseSite()
+        Dim ready As String = Site.Db
+        RegWrite("HKLM\SOFTWARE\PelveNia\AddOn\ImportConfiguration\ConfigServer", "127.0.0.1")
+    End Sub
+
+    <Fact>
+    Public Sub I8_AssetGridShowsTheHardwareTheHostLogged()
+        UseSite()
+        Dim host As String = clsGeneric.ReadHostName()
+        Site.Query("DELETE FROM Hardware WHERE HostName=@p0", host)
+        Dim f = Open()
+        ' The service's inventory run, sent through the console's Logging.LogAssets.
+        Call New AddOn.AssetMgmt.Hardware().CheckHardware()
+        Assert.True(WaitFor(Function() Site.Query("SELECT * FROM Hardware WHERE HostName=@p0", host).Rows.Count > 0))
+        Ui.Run(Sub()
+                   clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Pro
+                   Ui.SetMember(f, "IsLiceanceValid", True)
+                   SelectNode(f, "tvAddOn", "Asset MGMT")
+                   Ctl(Of UITab)(f, "TabControl1").SelectedTab = Page(f, 16)
+                   Dim grid = Ctl(Of Janus.Windows.GridEX.GridEX)(f, "dgHardware")
+                   Assert.Contains("Processor", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("HWName").Value)))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub I8_TroubleTicketReachesTheServer()
+        UseSite()
+        Dim note As String = "console ticket " & Guid.NewGuid().ToString("N")
+        Dim f = Open()
+        Ui.Run(Sub()
+                   clsFeatureLockUnlock.HMVersion = clsLiceance.Version.Pro
+                   f.ShowTroubleTicketTab()
+                   Ctl(Of EditBox)(f, "txtTroubleTicketNote").Text = note
+                   Ctl(Of UIButton)(f, "btnTroubleTicketSend").PerformClick()
+                   Assert.Equal("New Trouble Ticket inserted successfully ", Ui.LastMessage())
+               End Sub)
+        Assert.Equal(1, Site.Query("SELECT ID FROM TroubleTicket WHERE HostName=@p0 AND Note LIKE @p1", clsGeneric.ReadHostName(), note).Rows.Count)
+    End Sub
 End Class
