@@ -2,7 +2,7 @@
 # Assembles the web site folder served by fastcgi-mono-server4: the markup and files of 009_DA/site
 # and */site (web.config, Global.asax, App_Data, pages), and every built site assembly in bin/.
 # Files newer than the copy are copied (a rewrite would restart the site); AppConfig.Config only when
-# the folder has none (it keeps the saved settings).
+# the folder has none (it keeps the saved settings), and then the running site is restarted to read it.
 # Usage: tools/site.sh [SITEDIR]   (default /var/lib/pelvenia-site/www)
 cd "$(dirname "$0")/.."
 dir=${1:-/var/lib/pelvenia-site/www}
@@ -13,7 +13,7 @@ for d in 009_DA/site [0-9]*_part/site; do
     mkdir -p "$dir/$(dirname "$f")"; cp -u "$d/$f" "$dir/$f"
   done
 done
-[ -f "$dir/AppConfig.Config" ] || cp 009_DA/site/AppConfig.Config "$dir/"
+[ -f "$dir/AppConfig.Config" ] || { cp 009_DA/site/AppConfig.Config "$dir/"; touch "$dir/web.config"; }
 for p in 009_DA/src [0-9]*_part/src; do
   cp -u $p/bin/Debug/net48/*.dll "$dir/bin/" 2>/dev/null
 done

@@ -21,19 +21,6 @@ Friend Module Pages
 
     Private Function Prepare() As Boolean
         Dim db As String = Site.Db
-        ' settings saved with page sizes of 0 list no rows: the pages get the settings file's defaults back
-        Dim doc As New Xml.XmlDocument
-        doc.Load(Site.SiteDir & "AppConfig.Config")
-        Dim changed As Boolean = False
-        For Each s As String() In {New String() {"PageSize", "20"}, New String() {"HomePagePageSize", "10"}}
-            Dim e As Xml.XmlElement = CType(doc.SelectSingleNode("/appSettings/add[@key='" & s(0) & "']"), Xml.XmlElement)
-            If e.GetAttribute("value") = "0" Then e.SetAttribute("value", s(1)) : changed = True
-        Next
-        If changed Then
-            doc.Save(Site.SiteDir & "AppConfig.Config")
-            IO.File.SetLastWriteTime(Site.SiteDir & "web.config", Now)
-            Threading.Thread.Sleep(3000)
-        End If
         Site.Cookies.Add(New Cookie(".PELVENIAAUTH", Ticket("pages2-test"), "/", "127.0.0.1"))
         Return True
     End Function
