@@ -1389,7 +1389,7 @@ Public Class Clients
   Dim ds As DataSet = Nothing
 
   If Not tabClientInfo.SelectedTab Is Nothing Then
-   If tabClientInfo.SelectedTab.ID <> "tabBorderDiary" Then
+   If tabClientInfo.SelectedTab.ID <> "tabLogBook" Then
 
     Query = Nothing
     Query = CType(ViewState("ExportToExcelQuery"), String)

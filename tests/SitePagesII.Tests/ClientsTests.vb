@@ -40,6 +40,7 @@ Public Class ClientsTests
         page = page.Post(P & "btnAddRemoteAction")
         Assert.Equal("Reboot Action Added Successfully !!", Alert(page))
         Assert.Equal(1, Rows("SELECT * FROM tblAction WHERE HostName=@p0 AND Type='System' AND Command='Reboot'", "p2-cli").Count)
+        Assert.Contains("disk replaced", ClickImage(page, "btnExportToExcel").Html)
     End Sub
 
     <Fact>
