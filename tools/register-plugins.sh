@@ -30,3 +30,8 @@ for category in Performance DB Mail Connectivity Security Other; do
   printf '<values>\n%s</values>\n' "$values" >"$root/${category,,}/values.xml"
   echo "$category: $(echo "$values" | grep -o 'name="[^"]*"' | cut -d'"' -f2 | tr '\n' ' ')"
 done
+# An installer also writes the product's own entry under HKLM\Software\Microsoft\Windows\CurrentVersion\Uninstall
+# (which Windows always has; CheckInstalledSW, 028, lists it).
+un=${MONO_REGISTRY_PATH:-/etc/mono/registry}/LocalMachine/software/microsoft/windows/currentversion/uninstall/pelvenia
+mkdir -p "$un"
+printf '<values>\n<value name="DisplayName" type="string">PelveNia</value>\n<value name="DisplayVersion" type="string">4.0.0.0</value>\n<value name="InstallLocation" type="string">%s</value>\n</values>\n' "$PWD/014_PelveNia/src/bin/Debug/net48" >"$un/values.xml"

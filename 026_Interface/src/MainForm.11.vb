@@ -24,7 +24,7 @@ Partial Public Class MainForm
 
             PelveNia.Common.clsLiceance.Initialize()
 
-            ' Only the Client mode is checked locally. Every other value, including an
+            ' Only the Local mode is checked locally. Every other value, including an
             ' unrecognised one, goes to the server check through the logger service.
             If PelveNia.Common.clsLiceance.LiceanceVerificationAt = PelveNia.Common.clsLiceance.VerificationAt.Local Then
                 If PelveNia.Common.clsLiceance.IsExpired = False And PelveNia.Common.clsLiceance.IsRegistred = True Then
@@ -77,7 +77,7 @@ Partial Public Class MainForm
                     Me.lblRegistrationStatus.Text = PelveNia.Common.clsLiceance.ErrorMessage
                 End If
             Else
-                ' This branch is reached only for a verification mode that is neither Client nor
+                ' This branch is reached only for a verification mode that is neither Local nor
                 ' Server.
                 Me.lblRegistrationStatus.Text = ""
             End If

@@ -507,7 +507,9 @@ Public Class Session
             If ex.Number = 1146 AndAlso q.Contains(".") Then
                 ' a table of a database that does not exist: SQL Server says 913
                 Dim dbName = q.Substring(0, q.IndexOf("."c))
-                Using c = Exec("SELECT COUNT(*) FROM information_schema.SCHEMATA WHERE SCHEMA_NAME = '" & dbName.Replace("'", "''") & "'")
+                Dim cmd As New MySqlCommand("SELECT COUNT(*) FROM information_schema.SCHEMATA WHERE SCHEMA_NAME = @name", Db)
+                cmd.Parameters.AddWithValue("@name", dbName)
+                Using c = cmd.ExecuteReader()
                     c.Read()
                     If c.GetInt32(0) = 0 Then Throw New SqlError(913, "Could not find database ID for '" & dbName & "'. Database may not be activated yet or may be in transition.")
                 End Using

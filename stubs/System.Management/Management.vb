@@ -151,9 +151,6 @@ Public Class ManagementBaseObject
             Properties(propertyName).Value = value
         End Set
     End Property
-    Public Function GetPropertyValue(ByVal propertyName As String) As Object
-        Return Item(propertyName)
-    End Function
     Friend Sub Add(ByVal name As String, ByVal value As Object)
         Properties.Items(name) = New PropertyData(name, value)
     End Sub

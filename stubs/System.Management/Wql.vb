@@ -172,6 +172,7 @@ Friend Module Wql
             r.Add("DeviceID", mountPoint) : r.Add("Name", mountPoint) : r.Add("Caption", mountPoint)
             r.Add("DriveType", type) : r.Add("FileSystem", f(2)) : r.Add("VolumeName", f(0))
             r.Add("Description", If(type = 3, "Local Fixed Disk", "Network Connection"))
+            r.Add("VolumeSerialNumber", VolumeSerialNumber(mountPoint))
             Try
                 Dim d As New DriveInfo(mountPoint)
                 r.Add("Size", CULng(d.TotalSize)) : r.Add("FreeSpace", CULng(d.TotalFreeSpace))
@@ -181,6 +182,18 @@ Friend Module Wql
             rows.Add(r)
         Next
         Return rows
+    End Function
+
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Function statfs(ByVal path As String, ByVal buf As Byte()) As Integer
+    End Function
+
+    ''' <summary>The file system's id (statfs f_fsid, which ext4 and btrfs derive from their UUID) as Windows
+    ''' shows a volume serial number: 8 hex digits.</summary>
+    Private Function VolumeSerialNumber(ByVal mountPoint As String) As String
+        Dim buf(255) As Byte
+        If statfs(mountPoint, buf) <> 0 Then Return Nothing
+        Return BitConverter.ToUInt32(buf, 7 * IntPtr.Size).ToString("X8")
     End Function
 
     Private Function Interfaces() As String()

@@ -90,7 +90,6 @@ Namespace Telerik.WebControls
   ' Shown by the real suite while a call is under way; a plain postback needs no such panel.
   Public Class AjaxLoadingPanel
     Inherits Panel
-    Public Property Transparency As Integer
     Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
     End Sub
   End Class

@@ -249,8 +249,6 @@ Namespace Telerik.WebControls
     Private _grid As New ChartAppearance
     Public Property Skin As String
     Public Property Title As String = ""
-    Public Property ImageQuality As String
-    Public Property TempImagesFolder As String
     <PersistenceMode(PersistenceMode.InnerProperty)> _
     Public ReadOnly Property ChartSeriesCollection() As ChartSeriesCollection
       Get

@@ -77,7 +77,6 @@ Namespace Telerik.WebControls
     Inherits ButtonColumn
     Implements GridColumn
     Public Property UniqueName() As String Implements GridColumn.UniqueName
-    Public Property ConfirmText As String
     Public Property ImageUrl As String
   End Class
 
@@ -88,12 +87,6 @@ Namespace Telerik.WebControls
     Public Sub New()
       EditText = "Edit" : UpdateText = "Update" : CancelText = "Cancel"
     End Sub
-  End Class
-
-  Public Class GridHyperLinkColumn
-    Inherits HyperLinkColumn
-    Implements GridColumn
-    Public Property UniqueName() As String Implements GridColumn.UniqueName
   End Class
 
   ' A column the grid made itself from the data (AutoGenerateColumns).

@@ -29,7 +29,6 @@ Namespace Telerik.WebControls
     Inherits WebControl
     Public Property ContentUrl As String = ""
     Public Property InitiallyCollapsed As Boolean
-    Public Property Scrolling As String
     Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
       If InitiallyCollapsed Then Return
       If ContentUrl <> "" Then
@@ -53,7 +52,6 @@ Namespace Telerik.WebControls
     Inherits WebControl
     Public Property Text As String = ""
     Public Property Value As String = ""
-    Public Property PageViewID As String
     Public Property NavigateUrl As String
   End Class
 

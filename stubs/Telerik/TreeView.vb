@@ -60,7 +60,6 @@ Namespace Telerik.WebControls
     Private _nodes As New RadTreeNodeCollection
     Public Property CheckBoxes As Boolean
     Public Property AfterClientClick As String
-    Public Property BeforeClientClick As String
     Public Property ImagesBaseDir As String = ""
     Public Property Skin As String
     <PersistenceMode(PersistenceMode.InnerProperty)> _

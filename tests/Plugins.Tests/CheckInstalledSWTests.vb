@@ -20,7 +20,10 @@ Public Class CheckInstalledSWTests
     <Fact>
     Public Sub InstalledAndRemovedSoftwareIsCritical()
         Dim Plugin = Load("CheckInstalledSW", "028_HMPlugin")
-        Configure(Plugin, "AutoFix=False", "NumOfSW=0", "SWArray_0=PelveNia Removed App")
+        ' The stored list also holds the machine's other software (e.g. PelveNia's own entry): the check names the last new one only.
+        Dim Stored = CType(Activator.CreateInstance(Plugin.GetType().Assembly.GetTypes().First(Function(T) T.Name = "SoftwareMeteringCLS")).getList(""), Object()).
+            Where(Function(S) S IsNot Nothing AndAlso Not CStr(S).StartsWith("PelveNia Test App")).Select(Function(S, I) "SWArray_" & I + 1 & "=" & CStr(S))
+        Configure(Plugin, {"AutoFix=False", "NumOfSW=" & Stored.Count(), "SWArray_0=PelveNia Removed App"}.Concat(Stored).ToArray())
         Plugin.CheckNow()
         Assert.Equal(2, Plugin.LastStatus)
         Assert.Contains("Critical !  Found New SW Installed: PelveNia Test App (x64) ( Version: 1.0).", Plugin.LastStatusDetails)

@@ -8,7 +8,7 @@ Imports System.Web.Security
 
 ''' <summary>
 ''' The pages behind the site's login (clsBasePage), which the licence refuses here: the test signs its own forms
-''' ticket with the site's machineKey (web.config), as the site would after a login.
+''' ticket with keys it gives the served site's web.config (the site ships none), as the site would after a login.
 ''' </summary>
 Friend Module Pages
     Public Const P As String = "ctl00$ContentPlaceHolder1$"
@@ -30,6 +30,20 @@ Friend Module Pages
         Dim doc As New Xml.XmlDocument
         doc.Load(Site.SiteDir & "web.config")
         Dim mk As Xml.XmlElement = CType(doc.SelectSingleNode("//machineKey"), Xml.XmlElement)
+        If mk Is Nothing Then
+            Dim rng As New System.Security.Cryptography.RNGCryptoServiceProvider
+            Dim hex = Function(n As Integer) As String
+                          Dim b(n - 1) As Byte
+                          rng.GetBytes(b)
+                          Return BitConverter.ToString(b).Replace("-", "")
+                      End Function
+            mk = doc.CreateElement("machineKey")
+            mk.SetAttribute("validationKey", hex(64)) : mk.SetAttribute("decryptionKey", hex(32))
+            mk.SetAttribute("validation", "HMACSHA256") : mk.SetAttribute("decryption", "AES")
+            doc.SelectSingleNode("/configuration/system.web").AppendChild(mk)
+            doc.Save(Site.SiteDir & "web.config")
+            Threading.Thread.Sleep(3000) ' the site restarts with these keys
+        End If
         Dim keys As New MachineKeySection
         keys.ValidationKey = mk.GetAttribute("validationKey")
         keys.DecryptionKey = mk.GetAttribute("decryptionKey")
