@@ -30,7 +30,7 @@ userdb {
 mail_location = maildir:~/Maildir
 CONF
   echo "pelvenia:{PLAIN}pelvenia" > $D/users
-  ls $M/new $M/cur | grep -q ^welcome || printf 'From: peers@localhost\r\nTo: pelvenia@localhost\r\nSubject: Welcome to the local POP3 mailbox\r\nDate: Tue, 15 Dec 2026 01:00:00 +0000\r\n\r\nThis message was put here by tools/peers.sh.\r\n' > $M/new/welcome
+  ls $M/new $M/cur | grep -q welcome || printf 'From: peers@localhost\r\nTo: pelvenia@localhost\r\nSubject: Welcome to the local POP3 mailbox\r\nDate: Tue, 15 Dec 2026 01:00:00 +0000\r\n\r\nThis message was put here by tools/peers.sh.\r\n' > $M/new/1000000000.welcome
   chown -R mail:mail $D/mail
   dovecot -c $D/dovecot.conf </dev/null >/dev/null 2>&1
 fi

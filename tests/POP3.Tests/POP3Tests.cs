@@ -18,10 +18,11 @@ public class POP3Tests
 		return pop;
 	}
 
-	// Puts a message into the mailbox, fetches it as the newest one and deletes it again.
+	// Puts a message into the mailbox under a maildir name (delivery time first, so it sorts after the
+	// older ones and gets the highest number), fetches it as the newest one and deletes it again.
 	static string Fetch(POP3 pop, string message)
 	{
-		File.WriteAllText(Maildir + Guid.NewGuid().ToString("N"), message.Replace("\n", "\r\n"));
+		File.WriteAllText(Maildir + DateTimeOffset.UtcNow.ToUnixTimeSeconds() + "." + Guid.NewGuid().ToString("N"), message.Replace("\n", "\r\n"));
 		Assert.True(pop.Login(), pop.Error);
 		Assert.True(pop.GetMailboxDetails(), pop.Error);
 		int n = pop.TotalMailCount;
