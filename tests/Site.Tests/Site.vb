@@ -41,11 +41,24 @@ Public Class SiteFixture
         ' restart the site: from here on it runs on the settings Application_Start loads from the file
         File.SetLastWriteTime(SiteDir & "web.config", Now)
         Threading.Thread.Sleep(3000)
+        WaitForSite()
         ApplicationConfiguration.ServerName = "127.0.0.1"
         ApplicationConfiguration.DatabaseName = DbName
         ApplicationConfiguration.DatabaseUserName = "sa"
         ApplicationConfiguration.DatabasePassword = "PelveNia-sa1"
         ApplicationConfiguration.AuthMode = ApplicationConfiguration.AuthenticationMode.SQLServer
+    End Sub
+
+    ''' <summary>Waits until the restarted site answers again (a request while it starts gets 502).</summary>
+    Public Shared Sub WaitForSite()
+        For i As Integer = 1 To 60
+            Try
+                WebRequest.Create(Root & "HMLogger/Service.asmx").GetResponse().Close()
+                Return
+            Catch ex As WebException
+                Threading.Thread.Sleep(500)
+            End Try
+        Next
     End Sub
 
     Public Class Reply

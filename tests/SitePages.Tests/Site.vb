@@ -59,6 +59,7 @@ Friend Module Site
         doc.Save(SiteDir & "AppConfig.Config")
         File.SetLastWriteTime(SiteDir & "web.config", Now) ' the site reads its settings when it starts
         Threading.Thread.Sleep(3000)
+        WaitForSite()
         Return "Server=127.0.0.1;initial catalog=" & name & ";user id=sa;pwd=PelveNia-sa1"
     End Function
 
@@ -98,6 +99,18 @@ Friend Module Site
             Query("DELETE FROM ConfigType WHERE ConfigName=@p0", n)
             Query("DELETE FROM ConfigGroup WHERE HostName=@p0", n)
             Query("DELETE FROM tblAction WHERE HostName=@p0", n)
+        Next
+    End Sub
+
+    ''' <summary>Waits until the restarted site answers again (a request while it starts gets 502).</summary>
+    Public Sub WaitForSite()
+        For i As Integer = 1 To 60
+            Try
+                WebRequest.Create(Root & "HMLogger/Service.asmx").GetResponse().Close()
+                Return
+            Catch ex As WebException
+                Threading.Thread.Sleep(500)
+            End Try
         Next
     End Sub
 

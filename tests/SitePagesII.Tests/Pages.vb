@@ -43,6 +43,7 @@ Friend Module Pages
             doc.SelectSingleNode("/configuration/system.web").AppendChild(mk)
             doc.Save(Site.SiteDir & "web.config")
             Threading.Thread.Sleep(3000) ' the site restarts with these keys
+            Site.WaitForSite()
         End If
         Dim keys As New MachineKeySection
         keys.ValidationKey = mk.GetAttribute("validationKey")
