@@ -162,6 +162,28 @@ Public Class ConsoleTests
         Dim again = Open()
         Ui.Run(Sub() Assert.True(Ctl(Of UICheckBox)(again, "StartUPCheckBox").Checked))
     End Sub
+
+    <Fact>
+    Public Sub I2_StartupUpdateCheckShowsTheUpdateServersNewerRelease()
+        RegWrite("HKLM\SOFTWARE\PelveNia\CheckForUpdate\Enabled", "True")
+        RegWrite("HKLM\SOFTWARE\PelveNia\CheckForUpdate\ProxyAddress", "127.0.0.1")
+        RegWrite("HKLM\SOFTWARE\PelveNia\CheckForUpdate\ProxyPort", "3128")
+        Dim before As Integer = Ui.Messages.Count
+        Dim shown As New List(Of [Interface].VersionInfo)
+        Open() ' Timer1 runs the check a second after MainForm_Load
+        Assert.True(WaitFor(Function()
+                                Ui.Run(Sub() shown = Application.OpenForms.OfType(Of [Interface].VersionInfo)().ToList())
+                                Return shown.Count > 0
+                            End Function))
+        Forms.AddRange(shown)
+        Ui.Run(Sub()
+                   Dim info = Assert.Single(shown)
+                   Assert.Equal("A new version is available: 1.0", Ctl(Of Label)(info, "Version").Text)
+                   Assert.Equal("Release 1.0" & vbCrLf & "First release.", Ctl(Of TextBox)(info, "TextBox1").Text)
+                   Assert.Equal("http://updates.example/download/", Ctl(Of LinkLabel)(info, "LinkLabel1").Text)
+               End Sub)
+        Assert.Equal(before, Ui.Messages.Count)
+    End Sub
     <Fact>
     Public Sub I3_EmailTestButtonSendsThroughTheSmtpServer()
         Dim f = Open()
