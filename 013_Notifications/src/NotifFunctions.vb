@@ -2,30 +2,10 @@ Imports System.Drawing
 Imports System.Xml
 
 ''' <summary>
-''' Registry, XML, log and icon helpers the notification classes call.
+''' Registry, XML, log and icon helpers the notification classes call (ReadValue and WriteStringValue are
+''' PelveNia.Common's RegistryFunctions).
 ''' </summary>
 Module NotifFunctions
-
-    Public Function ReadValue(ByVal KeyName As String, ByRef KeyValue As String) As Boolean
-        ReadValue = False
-        Try
-            Dim WshShell = CreateObject("Wscript.Shell")
-            KeyValue = WshShell.RegRead(KeyName)
-            ReadValue = True
-        Catch
-        End Try
-    End Function
-
-    Public Function WriteStringValue(ByVal KeyName As String, ByVal KeyValue As String) As Boolean
-        WriteStringValue = True
-        Try
-            Dim WshShell = CreateObject("Wscript.Shell")
-            WshShell.RegWrite(KeyName, KeyValue, "REG_SZ")
-        Catch
-            WriteStringValue = False
-            TextFileLogging("Failed to Write registry value: " & KeyName)
-        End Try
-    End Function
 
     Public Function DeleteValue(ByVal KeyName As String) As Boolean
         DeleteValue = True

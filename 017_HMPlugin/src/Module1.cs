@@ -76,12 +76,6 @@ namespace HM_Plugin
             Hostname = Environment.MachineName;
         }
 
-        public static string GetHostnameAlias()
-        {
-            string Value = null;
-            return ReadValue(@"HKLM\SOFTWARE\PelveNia\HostName", ref Value) ? Value : Environment.MachineName;
-        }
-
         // Calls a Public Shared method of the host's module CallerNamespace.TypeName.
         private static void CallHost(string TypeName, string MethodName, params object[] Parameters)
         {

@@ -452,12 +452,6 @@ Namespace Telerik.WebControls
         _view.AutoGenerateColumns = value
       End Set
     End Property
-    Public ReadOnly Property Items() As DataGridItemCollection
-      Get
-        Return _view.Items
-      End Get
-    End Property
-
     Protected Overrides Sub CreateChildControls()
       Controls.Add(_view)
     End Sub

@@ -10,9 +10,6 @@ Namespace CheckMSSQL
         Const CONNECT_OK As Integer = 0
         Const CONNECT_ERROR As Integer = 2
 
-        Public Sub New()
-        End Sub
-
         ''' <summary>
         ''' Returns 0 when the login succeeds and 2 when it fails for any reason. Windows
         ''' authentication sends no user name or password.
